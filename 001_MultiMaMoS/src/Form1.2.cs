@@ -15,7 +15,6 @@ using UserC;
 
 namespace MultiMaMoS
 {
-    [DesignerGenerated]
     public partial class Form1 : Form
     {
         /// <summary>
@@ -227,7 +226,7 @@ namespace MultiMaMoS
             rNode = tvAddRootNode(tv, "Devices found:");
 
             // Discovery messages go to the limited broadcast address on bPort.
-            udpRep = new IPEndPoint(IPAddress.Broadcast, bPort);
+            udpRep = new IPEndPoint(IPAddress.Parse(modINI.ReadIni("MainSettings", "DiscoveryAddress", mMain.StrPlikIni, IPAddress.Broadcast.ToString())), bPort);
 
             // Port 0 lets the system choose the local port. The flag is cleared because this bind
             // already uses the current uzywajIP.
@@ -690,12 +689,5 @@ namespace MultiMaMoS
 
             return tmp;
         }
-
-        private delegate void SetVsBarCallback(ToolStripProgressBar vs, int value);
-        private delegate void InitVsBarCallback(ToolStripProgressBar vs, int maxVal);
-        private delegate void SetTextCallback(Control ctrl, string text);
-        private delegate void tvAddNodeCallback(TreeView tView, TreeNode pNode, clsSEC nSec, bool bolReczny = false);
-        private delegate void SetRtbTxtCallback(RichTextBox rtb, string text, bool isAppend);
-        private delegate void SetCtrlStateCallback(Control ctrl, bool enabled);
     }
 }

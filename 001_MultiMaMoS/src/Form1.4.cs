@@ -12,11 +12,24 @@ using System.Threading;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
+using UserC;
 
 namespace MultiMaMoS
 {
     public partial class Form1 : Form
     {
+
+        private void UsunImage1()
+        {
+            foreach (TreeNode r in rNode.Nodes)
+            {
+                if (r.SelectedImageIndex == 1)
+                {
+                    r.ImageIndex = 0;
+                    r.SelectedImageIndex = 0;
+                }
+            }
+        }
 
         /// <summary>
         /// Clears the panel-2 marker from every device node, so at most one device shows image 2;
@@ -57,6 +70,55 @@ namespace MultiMaMoS
                 }
             }
         }
+
+        private void RadioButton1_MouseUp(object sender, MouseEventArgs e)
+        {
+            try
+            {
+                string MAC_T = "FF:FF:FF:FF:FF:FF";
+                switch (tv.SelectedNode.Level)
+                {
+                    case 0:
+                        {
+                            RadioButton1.Checked = false;
+                            RadioButton2.Checked = false;
+                            RadioButton3.Checked = false;
+                            RadioButton4.Checked = false;
+                            RadioButton5.Checked = false;
+                            return;
+                        }
+
+                    case 1:
+                        {
+                            UsunImage1();
+                            MAC_T = tv.SelectedNode.Nodes[1].Text;
+                            tv.SelectedNode.ImageIndex = 1;
+                            tv.SelectedNode.SelectedImageIndex = 1;
+                            break;
+                        }
+
+                    case 2:
+                        {
+                            UsunImage1();
+                            MAC_T = tv.SelectedNode.Parent.Nodes[1].Text;
+                            tv.SelectedNode.Parent.ImageIndex = 1;
+                            tv.SelectedNode.Parent.SelectedImageIndex = 1;
+                            break;
+                        }
+                }
+                RadioButton1.Checked = true;
+                RadioButton2.Checked = false;
+                RadioButton3.Checked = false;
+                RadioButton4.Checked = false;
+                RadioButton5.Checked = false;
+                mMain.MAC1 = MAC_T;
+                tv.Refresh();
+            }
+            catch (Exception ex)
+            {
+            }
+        }
+
 
         /// <summary>
         /// Binds the chosen device to panel 2 by MAC. Child 1 of a device node holds its MAC, so a
@@ -107,13 +169,62 @@ namespace MultiMaMoS
                 RadioButton3.Checked = false;
                 RadioButton4.Checked = false;
                 RadioButton5.Checked = false;
-                mMain.MAC1 = MAC_T;
+                mMain.MAC2 = MAC_T;
                 tv.Refresh();
             }
             catch (Exception ex)
             {
             }
         }
+
+        private void RadioButton3_MouseUp(object sender, MouseEventArgs e)
+        {
+            try
+            {
+                string MAC_T = "FF:FF:FF:FF:FF:FF";
+                switch (tv.SelectedNode.Level)
+                {
+                    case 0:
+                        {
+                            RadioButton1.Checked = false;
+                            RadioButton2.Checked = false;
+                            RadioButton3.Checked = false;
+                            RadioButton4.Checked = false;
+                            RadioButton5.Checked = false;
+                            return;
+                        }
+
+                    case 1:
+                        {
+                            UsunImage3();
+                            MAC_T = tv.SelectedNode.Nodes[1].Text;
+                            tv.SelectedNode.ImageIndex = 3;
+                            tv.SelectedNode.SelectedImageIndex = 3;
+                            break;
+                        }
+
+                    case 2:
+                        {
+                            UsunImage3();
+                            MAC_T = tv.SelectedNode.Parent.Nodes[1].Text;
+                            tv.SelectedNode.Parent.ImageIndex = 3;
+                            tv.SelectedNode.Parent.SelectedImageIndex = 3;
+                            break;
+                        }
+                }
+                RadioButton1.Checked = false;
+                RadioButton2.Checked = false;
+                RadioButton3.Checked = true;
+                RadioButton4.Checked = false;
+                RadioButton5.Checked = false;
+                mMain.MAC3 = MAC_T;
+                tv.Refresh();
+            }
+            catch (Exception ex)
+            {
+            }
+        }
+
 
         /// <summary>
         /// Same as the panel-2 handler, but for panel 4 and image 4.

@@ -45,7 +45,7 @@ namespace MultiMaMoS
 
         private delegate void SetVsBarCallback(ToolStripProgressBar vs, int value);
 
-        public delegate void ZdAutoEventHandler();
+        private delegate void SimpleCallback();
 
         private static async Task ReadAndDisplayFilesAsync()
         {

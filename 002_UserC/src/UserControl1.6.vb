@@ -304,7 +304,7 @@ Partial Public Class UserControl1
         End Set
     End Property
 
-    Property ReadingsActive() As Boolean
+    Property wlIdaOdczyty() As Boolean
         Get
             Return _readingsActive
         End Get
@@ -347,7 +347,7 @@ Partial Public Class UserControl1
         End Set
     End Property
 
-    Property DisplayIndex1() As Integer
+    Property wlDispl_1() As Integer
         Get
             Return _Displ_1
         End Get
@@ -364,7 +364,7 @@ Partial Public Class UserControl1
         End Set
     End Property
 
-    Property DisplayIndex2() As Integer
+    Property wlDispl_2() As Integer
         Get
             Return _Displ_2
         End Get
@@ -378,7 +378,7 @@ Partial Public Class UserControl1
         End Set
     End Property
 
-    Property DisplayIndex3() As Integer
+    Property wlDispl_3() As Integer
         Get
             Return _Displ_3
         End Get
@@ -392,7 +392,7 @@ Partial Public Class UserControl1
         End Set
     End Property
 
-    Property DisplayIndex4() As Integer
+    Property wlDispl_4() As Integer
         Get
             Return _Displ_4
         End Get

@@ -433,6 +433,7 @@ Partial Public Class UserControl1
     End Class
 
     Private Delegate Sub Czyscimy()
+    Private Delegate Sub Mierzymy()
     Public Delegate Sub Dlg_StrArg(ByVal value As String)
     Private Delegate Sub tvAddNodeCallback(ByVal tView As TreeView, ByVal pNode As TreeNode, ByVal nSec As Object)
 

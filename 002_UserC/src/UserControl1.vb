@@ -121,6 +121,8 @@ Partial Public Class UserControl1
     Public intVisibleG3 As Integer
 
     Private bolInputs As Boolean
+    Private bolMoznaReconnect As Boolean
+    Private arrLang As Hashtable
 
 
 

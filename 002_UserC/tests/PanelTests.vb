@@ -1,0 +1,140 @@
+''' <summary>
+''' The panel on a shown form, fed the replies its Modbus master would hand it.
+''' </summary>
+Public Class PanelTests
+    Implements IDisposable
+
+    Private ReadOnly f As New Form
+    Private ReadOnly p As New UserControl1
+
+    Public Sub New()
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Dim lang As New Hashtable
+        For i = 1 To 9
+            lang("strAlarm_00" & i) = "A" & i
+        Next
+        For i = 11 To 21
+            lang("strStatus" & i) = "S" & i
+        Next
+        f.Controls.Add(p)
+        f.Show()
+        p.wlTablJezyka = lang
+        p.wlPrzeladojJezyk = True
+        p.wlIpAddress = "127.0.0.5"
+        p.wlMACAddress = "00:1A:2B:3C:4D:5E"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        f.Dispose()
+    End Sub
+
+    Private Sub Odpowiedz(ByVal func As Byte, ByVal values() As Byte)
+        Wywolaj(p, "MBmaster_OnResponseData", CUShort(func), CByte(0), func, values)
+    End Sub
+
+    ' 84 input registers (120 with firmware) as the device sends them, high byte first.
+    Private Shared Function Rejestry(ByVal firmware As Byte) As Byte()
+        Dim b(If(firmware > 0, 239, 167)) As Byte
+        CType({0, 209, 4, 210, &H80, 0, &H30, &H39, 0, 5}, Byte()).CopyTo(b, 0)   ' values of channels 1-5
+        CType({0, 0, 65, 0, 3, 0, 9, 14, 19, 0}, Byte()).CopyTo(b, 16)            ' names: O2, CO2 (65 - 64), CO, H2 (by its second byte), Q0
+        CType({1, 1, 0, 0, 0, 0, 4, 2, 6, 255}, Byte()).CopyTo(b, 32)             ' units and decimal places
+        b(83) = 3                                                                 ' status
+        b(84) = 2
+        b(118) = firmware
+        If firmware > 0 Then Text.Encoding.ASCII.GetBytes("PUMP01").CopyTo(b, 168)
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub ReadingShowsNamesValuesUnitsStatusRelaysAlarmAndRecord()
+        Dim czas As New Date(2024, 1, 2, 10, 20, 30)
+        Dim rekord As ClsWynikiBin = Nothing
+        AddHandler p.PrzyszlyWynikiBin, Sub(s, e) rekord = s
+        p.wlAlarmType1 = 1
+        p.wlIdaOdczyty = True
+        p.wlReadOuts = czas
+        Dim grid As DataGridView = Pole(p, "Grid0")
+        Assert.True(Czekaj(Function() grid.Rows.Count = 1))
+        ' The device is in the ping results.
+        Ustaw(p, "bolBrakWSieci", False)
+
+        Odpowiedz(2, New Byte() {5, 0})
+        Odpowiedz(4, Rejestry(0))
+        Assert.True(Czekaj(Function() rekord IsNot Nothing))
+
+        ' The "# ##0" pattern keeps its space below 1000.
+        Assert.Equal({"O2", " 20.9", "%", "CO2", "1 234", "ppm", "CO", "---", "ppm", "H2", " 123.45", "mg/m3", "S14"},
+                     {"NameLabel1", "lblVal1", "lblUnit1", "NameLabel2", "lblVal2", "lblUnit2", "NameLabel3", "lblVal3", "lblUnit3",
+                      "NameLabel4", "lblVal4", "lblUnit4", "lblStatus"}.Select(Function(n) Tekst(p, n)))
+        Assert.Equal({"10:20:30", "O2", " 20.9", "%", "S14", "On", "Off", "On"},
+                     {"VALUE_2", "VALUE_3", "VALUE_4", "VALUE_5", "STATUS", "REL1", "REL2", "ALARM"}.Select(Function(c) CStr(grid.Rows(0).Cells(c).Value)))
+        With rekord
+            Assert.Equal(czas.ToOADate(), .DataCzas)
+            Assert.Equal(New Byte() {127, 0, 0, 5}, {.Ip1, .Ip2, .Ip3, .Ip4})
+            Assert.Equal(New UShort() {0, &H1A, &H2B, &H3C, &H4D, &H5E}, {.MAC1, .MAC2, .MAC3, .MAC4, .MAC5, .MAC6})
+            Assert.Equal(New UShort() {0, 65 * 256, 3 * 256, 9 * 256 + 14}, {.Name1, .Name2, .Name3, .Name4})
+            Assert.Equal(New UShort() {209, 1234, 32768, 12345}, {.Valu1, .Valu2, .Valu3, .Valu4})
+            Assert.Equal(New UShort() {257, 0, 0, 4 * 256 + 2}, {.UnDP1, .UnDP2, .UnDP3, .UnDP4})
+            Assert.Equal(3 * 256 + 2, .Satat)
+            ' First discrete-input byte high, alarm state low.
+            Assert.Equal(5 * 256 + 1, .Vac01)
+        End With
+
+        ' Channel 5's name comes from the connection names once a reply has shown firmware;
+        ' decimal places 255 multiply by ten.
+        p.wlDispl_1 = 4
+        ' Under Mono the first Invoke on the hidden alarm label ran on that reply's worker thread
+        ' and made the label's handle there, so a later Invoke on it waits forever: the next
+        ' replies run with the alarm off.
+        p.wlAlarmType1 = 0
+        For Each nazwa In {"Q0", "PUMP01"}
+            rekord = Nothing
+            Odpowiedz(4, Rejestry(1))
+            Assert.True(Czekaj(Function() rekord IsNot Nothing))
+            Assert.Equal(nazwa, Tekst(p, "NameLabel1"))
+        Next
+        Assert.Equal({" 50", "hPa"}, {Tekst(p, "lblVal1"), Tekst(p, "lblUnit1")})
+    End Sub
+
+    <Fact>
+    Public Sub AlarmFollowsTheRelaysByTheChosenRule()
+        ' Alarm type 1-3 (rule, invert relay 1, invert relay 2), relay 1, relay 2, expected alarm.
+        For Each c In {({0, 0, 0, 1, 1}, 255), ({1, 0, 0, 1, 0}, 1), ({1, 1, 0, 1, 0}, 0), ({2, 0, 1, 1, 0}, 1),
+                       ({3, 0, 0, 0, 1}, 1), ({3, 1, 0, 1, 0}, 0), ({4, 0, 0, 1, 1}, 1), ({4, 0, 1, 1, 0}, 1), ({4, 1, 1, 1, 0}, 0)}
+            p.wlAlarmType1 = c.Item1(0)
+            p.wlAlarmType2 = c.Item1(1)
+            p.wlAlarmType3 = c.Item1(2)
+            Ustaw(p, "bits", New Boolean() {c.Item1(3) = 1, c.Item1(4) = 1})
+            Wywolaj(p, "subCZyJestAlarm")
+            Assert.Equal(c.Item2, Pole(p, "intAlarmVal"))
+        Next
+        Assert.Equal(Color.Black, CType(Pole(p, "pnlAlarmIndi"), Panel).BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub AlarmSettingsRoundTripThroughHoldingRegister8()
+        Dim combo = Function(n As Integer) CType(Pole(p, "AlarmCombo" & n), ComboBox)
+        ' Alarm type 1-3 and the register value they give.
+        For Each c In {({0, 0, 0}, 0), ({1, 0, 0}, 3), ({1, 1, 0}, 1), ({2, 0, 0}, 12), ({2, 0, 1}, 4),
+                       ({3, 0, 0}, 31), ({3, 1, 0}, 23), ({3, 0, 1}, 29), ({3, 1, 1}, 21),
+                       ({4, 0, 0}, 15), ({4, 1, 0}, 7), ({4, 0, 1}, 13), ({4, 1, 1}, 5)}
+            p.wlAlarmType1 = c.Item1(0)
+            p.wlAlarmType2 = c.Item1(1)
+            p.wlAlarmType3 = c.Item1(2)
+            Wywolaj(p, "fnWarunkiAlarmuDlaMAMOSa")
+            Assert.Equal(c.Item2, Pole(p, "HR8Val"))
+
+            ' Read back as the device returns register 8.
+            For n = 1 To 3
+                combo(n).SelectedIndex = -1
+            Next
+            Odpowiedz(3, New Byte() {0, c.Item2})
+            Assert.Equal(c.Item1(0), combo(1).SelectedIndex)
+            If c.Item1(0) <> 0 And c.Item1(0) <> 2 Then Assert.Equal(c.Item1(1), combo(2).SelectedIndex)
+            If c.Item1(0) >= 2 Then Assert.Equal(c.Item1(2), combo(3).SelectedIndex)
+            Assert.False(CType(Pole(p, "chkLEDonly"), CheckBox).Checked)
+        Next
+        Odpowiedz(3, New Byte() {0, 128 + 15})
+        Assert.True(CType(Pole(p, "chkLEDonly"), CheckBox).Checked)
+    End Sub
+End Class
