@@ -25,7 +25,7 @@ namespace MultiMaMoS
             FormBorderStyle = FormBorderStyle.Sizable;
             MaximizeBox = true;
             MinimizeBox = true;
-            WindowState = FormWindowState.Maximized;
+            Bounds = Screen.PrimaryScreen.WorkingArea;
             PodepnijPanel(UserControl11, mMain.MAC1);
             PodepnijPanel(UserControl12, mMain.MAC2);
             PodepnijPanel(UserControl13, mMain.MAC3);
@@ -59,7 +59,6 @@ namespace MultiMaMoS
         /// </summary>
         private void PokazOknoRescan()
         {
-            WindowState = FormWindowState.Normal;
             GroupBox2.Visible = false;
             TableLayoutPanel1.Visible = false;
             GroupBox1.Visible = true;
