@@ -326,7 +326,7 @@ Partial Public Class UserControl1
 
             'resposable for Vis2 display
             CzytajStrone(9)
-            EDATA(2) = IIf(cboR1Mode.SelectedIndex = 1, 85, 0)
+            EDATA(2) = IIf(cboR2Mode.SelectedIndex = 1, 85, 0)
             ZapiszStrone(9, EDATA(1), EDATA(2), EDATA(3), EDATA(4))
 
             ' Page 8 holds NumericUpDown3 then NumericUpDown4. This is the reverse of page 6,
