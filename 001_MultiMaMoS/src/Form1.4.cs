@@ -289,6 +289,8 @@ namespace MultiMaMoS
         [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         private void Button5_Click(object sender, EventArgs e)
         {
+            // Closing saves the settings before the application ends.
+            Close();
             ProjectData.EndApp();
         }
 

@@ -359,6 +359,8 @@ Partial Public Class UserControl1
 
             LicznikPomiarow = LicznikPomiarow + 1
 
+            ' The grids belong to the UI thread, so they are filled there, as AddRows does.
+            Grid0.Invoke(Sub()
             Grid0.Rows(0).Cells("VALUE_1").Value = NrPomiaru
             Grid0.Rows(0).Cells("VALUE_2").Value = ts(1)
             Grid0.Rows(0).Cells("VALUE_3").Value = NameLabel1.Text
@@ -431,6 +433,7 @@ Partial Public Class UserControl1
             Grid3.Rows(0).Cells("REL2").Value = IIf(bits(1) = True, "On", "Off")
             Grid3.Rows(0).Cells("ALARM").Value = IIf(intAlarmVal = 1, "On", "Off")
             If intAlarmVal = 255 Then Grid3.Rows(0).Cells("ALARM").Value = "---"
+                         End Sub)
 
 
             _results.Wt = _timeStamp
