@@ -147,6 +147,37 @@ namespace MultiMaMoS.Tests
         }
 
         /// <summary>
+        /// Picking another adapter remembers its index and searches again from its address.
+        /// </summary>
+        [Fact]
+        public void ChosenAdapterRebindsAndSearchesAgain()
+        {
+            var f = NowaForma("");
+            var dev = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0));
+            dev.Client.ReceiveTimeout = 5000;
+            try
+            {
+                var lista = (List<IPAddress>)Priv.Get(f, "ListaAdresow");
+                lista.AddRange(new[] { IPAddress.Loopback, IPAddress.Parse("127.0.0.2") });
+                var nic = (ComboBox)Priv.Get(f, "cmbListNIC");
+                nic.Items.AddRange(new object[] { "lo [a]", "lo [b]" });
+                Priv.Set(f, "udpRep", dev.Client.LocalEndPoint);
+                nic.SelectedIndex = 1;
+
+                var ini = typeof(Form1).Assembly.GetType("MultiMaMoS.modINI");
+                Assert.Equal(1, Priv.Get(ini, "NetworkInterfaceIndex"));
+                IPEndPoint od = null;
+                Assert.Equal("PW\r\nPG\r\n", Tekst(dev.Receive(ref od)));
+                Assert.Equal(IPAddress.Parse("127.0.0.2"), od.Address);
+            }
+            finally
+            {
+                dev.Close();
+                f.Dispose();
+            }
+        }
+
+        /// <summary>
         /// "Added the address manually": OK in the dialog searches that IP and port over TCP and
         /// adds the device as "Manual"; Cancel leaves directIP empty.
         /// </summary>
