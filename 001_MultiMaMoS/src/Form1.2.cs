@@ -225,7 +225,8 @@ namespace MultiMaMoS
             tmrOdczyty.Interval = mMain.intPeriod * 1000;
             rNode = tvAddRootNode(tv, "Devices found:");
 
-            // Discovery messages go to the limited broadcast address on bPort.
+            // Discovery messages go to DiscoveryAddress from the INI, by default the limited
+            // broadcast address, on bPort.
             udpRep = new IPEndPoint(IPAddress.Parse(modINI.ReadIni("MainSettings", "DiscoveryAddress", mMain.StrPlikIni, IPAddress.Broadcast.ToString())), bPort);
 
             // Port 0 lets the system choose the local port. The flag is cleared because this bind
