@@ -42,7 +42,7 @@ Public Class Master
 
     Public strIPaddr As String
     ''' <summary>
-    ''' The connected socket; Nothing when the connection failed, was lost or was closed.
+    ''' The connected socket; Nothing when the connection was lost or was closed.
     ''' </summary>
     Public tcpAsyCl As Net.Sockets.Socket
 
@@ -54,19 +54,20 @@ Public Class Master
     Public Sub New(ByVal ip As String, ByVal port As Integer)
         strIPaddr = ip
         Dim s As New Net.Sockets.Socket(Net.Sockets.AddressFamily.InterNetwork, Net.Sockets.SocketType.Stream, Net.Sockets.ProtocolType.Tcp)
+        ' A refused or timed-out connection is raised, so the caller can show why.
         Try
             Dim ar As IAsyncResult = s.BeginConnect(Net.IPAddress.Parse(ip), port, Nothing, Nothing)
-            If ar.AsyncWaitHandle.WaitOne(TimeOut) Then
-                s.EndConnect(ar)
-                tcpAsyCl = s
-                Dim thr As New Threading.Thread(AddressOf Czytaj)
-                thr.Name = "Master " & ip & ":" & port
-                thr.IsBackground = True
-                thr.Start(s)
-            End If
-        Catch ex As Exception
+            If Not ar.AsyncWaitHandle.WaitOne(TimeOut) Then Throw New Net.Sockets.SocketException(10060)
+            s.EndConnect(ar)
+        Catch
+            s.Close()
+            Throw
         End Try
-        If tcpAsyCl Is Nothing Then s.Close()
+        tcpAsyCl = s
+        Dim thr As New Threading.Thread(AddressOf Czytaj)
+        thr.Name = "Master " & ip & ":" & port
+        thr.IsBackground = True
+        thr.Start(s)
     End Sub
 
     Public ReadOnly Property Connected() As Boolean

@@ -383,6 +383,12 @@ Partial Public Class UserControl1
         EnableDoubleBuffered(Grid2)
         EnableDoubleBuffered(Grid3)
 
+        ' Worker threads Invoke these hidden controls, so their handles are made here, on the UI
+        ' thread.
+        Dim h As IntPtr = Panel6.Handle
+        h = TextBox1.Handle
+        h = lblAlarm.Handle
+
     End Sub
 
 End Class

@@ -86,21 +86,14 @@ Public Class MasterTests
         dev.Close()
         Assert.Equal("exc 0 0 0 25", Zdarzenie())
         Assert.Equal("reconnect", Zdarzenie())
-        Assert.Null(m.tcpAsyCl)
         m.ReadInputRegister(4, 0, 0, 84)
         Assert.Equal("exc 4 0 4 253", Zdarzenie())
         Assert.Throws(Of InvalidOperationException)(Sub() m.ReadCPU())
     End Sub
 
     <Fact>
-    Public Sub DisconnectAsksForNoReconnectAndARefusedLinkStaysNothing()
+    Public Sub DisconnectAsksForNoReconnect()
         m.disconnect()
         Assert.Equal("none", Zdarzenie(500))
-
-        Dim wolny As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        wolny.Start()
-        Dim port As Integer = CType(wolny.LocalEndpoint, Net.IPEndPoint).Port
-        wolny.Stop()
-        Assert.Null(New Master("127.0.0.1", port).tcpAsyCl)
     End Sub
 End Class

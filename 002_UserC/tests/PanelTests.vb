@@ -83,10 +83,6 @@ Public Class PanelTests
         ' Channel 5's name comes from the connection names once a reply has shown firmware;
         ' decimal places 255 multiply by ten.
         p.wlDispl_1 = 4
-        ' Under Mono the first Invoke on the hidden alarm label ran on that reply's worker thread
-        ' and made the label's handle there, so a later Invoke on it waits forever: the next
-        ' replies run with the alarm off.
-        p.wlAlarmType1 = 0
         For Each nazwa In {"Q0", "PUMP01"}
             rekord = Nothing
             Odpowiedz(4, Rejestry(1))
@@ -94,6 +90,59 @@ Public Class PanelTests
             Assert.Equal(nazwa, Tekst(p, "NameLabel1"))
         Next
         Assert.Equal({" 50", "hPa"}, {Tekst(p, "lblVal1"), Tekst(p, "lblUnit1")})
+    End Sub
+
+    ' A device on 127.0.0.5:502 that answers every read on its link (klient); channel 1 reads wartosc.
+    Private klient As Net.Sockets.Socket
+    Private Function Urzadzenie(ByVal wartosc As Byte) As Net.Sockets.TcpListener
+        Dim lsn As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.5"), 502)
+        lsn.Start()
+        Dim t As New Threading.Thread(
+            Sub()
+                Try
+                    klient = lsn.AcceptSocket()
+                    Using s As Net.Sockets.Socket = klient
+                        Dim z(11) As Byte
+                        Do While s.Receive(z) = 12
+                            Dim d() As Byte = If(z(7) = 2, New Byte() {1, 0}, Rejestry(0))
+                            If z(7) = 4 Then d(1) = wartosc
+                            s.Send(New Byte() {z(0), z(1), 0, 0, 0, d.Length + 3, z(6), z(7), d.Length}.Concat(d).ToArray())
+                        Loop
+                    End Using
+                Catch ex As Exception
+                End Try
+            End Sub)
+        t.IsBackground = True
+        t.Start()
+        Return lsn
+    End Function
+
+    <Fact>
+    Public Sub LostDeviceShowsTheOverlayWithItsReasonAndItsValuesOnceBack()
+        Dim nakladka As Panel = Pole(p, "Panel6")
+        p.wlDicPing = New Dictionary(Of String, String) From {{"00:1A:2B:3C:4D:5E", "127.0.0.5"}}
+        p.wlIdaOdczyty = True
+        Dim dev = Urzadzenie(209)
+        p.wlReadOuts = Now
+        Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 20.9"))
+
+        ' The device goes: the link drops, the reconnect is refused and says so in a message box.
+        dev.Stop()
+        klient.Close()
+        Dim okno As Form = Nothing
+        Assert.True(Czekaj(Function()
+                               okno = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(o) o IsNot f)
+                               Return okno IsNot Nothing
+                           End Function))
+        okno.Invoke(Sub() okno.Close())
+        p.wlReadOuts = Now
+        Assert.True(Czekaj(Function() nakladka.Visible And Tekst(p, "TextBox1") = "Connection refused"))
+
+        dev = Urzadzenie(210)
+        p.wlReadOuts = Now
+        Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 21.0" And Not nakladka.Visible))
+        p.rozl()
+        dev.Stop()
     End Sub
 
     <Fact>
