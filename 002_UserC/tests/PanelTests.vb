@@ -16,6 +16,9 @@ Public Class PanelTests
         For i = 11 To 21
             lang("strStatus" & i) = "S" & i
         Next
+        lang("strUnit_008") = "Close"
+        lang("strUnit_009") = "Settings"
+        lang("strUnit_010") = "Close"
         f.Controls.Add(p)
         f.Show()
         p.wlTablJezyka = lang
@@ -92,23 +95,47 @@ Public Class PanelTests
         Assert.Equal({" 50", "hPa"}, {Tekst(p, "lblVal1"), Tekst(p, "lblUnit1")})
     End Sub
 
-    ' A device on 127.0.0.5:502 that answers every read on its link (klient); channel 1 reads wartosc.
-    Private klient As Net.Sockets.Socket
-    Private Function Urzadzenie(ByVal wartosc As Byte) As Net.Sockets.TcpListener
-        Dim lsn As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.5"), 502)
+    ' A device on 127.0.0.5: Modbus TCP on port 502 (channel 1 reads wartosc, a write is echoed)
+    ' and the CPU page service on port 5000 (strony); linki are its links.
+    Private ReadOnly strony As New Dictionary(Of Byte, Byte())
+    Private ReadOnly linki As New List(Of Net.Sockets.Socket)
+
+    Private Function Urzadzenie(ByVal wartosc As Byte) As Net.Sockets.TcpListener()
+        Return {Sluchaj(502, 12, Function(z)
+                                     Dim d() As Byte = If(z(7) = 2, New Byte() {1, 0}, If(z(7) = 3, New Byte() {0, 0}, Rejestry(0)))
+                                     If z(7) = 4 Then d(1) = wartosc
+                                     If z(7) = 6 Then Return z
+                                     Return New Byte() {z(0), z(1), 0, 0, 0, d.Length + 3, z(6), z(7), d.Length}.Concat(d).ToArray()
+                                 End Function),
+                Sluchaj(5000, 7, Function(z)
+                                     If z(0) = 19 Then strony(z(2)) = z.Skip(3).ToArray()
+                                     Return New Byte() {z(0), z(2)}.Concat(If(strony.ContainsKey(z(2)), strony(z(2)), New Byte(3) {})).ToArray()
+                                 End Function)}
+    End Function
+
+    Private Function Sluchaj(ByVal port As Integer, ByVal dl As Integer, ByVal odpowiedz As Func(Of Byte(), Byte())) As Net.Sockets.TcpListener
+        Dim lsn As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.5"), port)
         lsn.Start()
         Dim t As New Threading.Thread(
             Sub()
                 Try
-                    klient = lsn.AcceptSocket()
-                    Using s As Net.Sockets.Socket = klient
-                        Dim z(11) As Byte
-                        Do While s.Receive(z) = 12
-                            Dim d() As Byte = If(z(7) = 2, New Byte() {1, 0}, Rejestry(0))
-                            If z(7) = 4 Then d(1) = wartosc
-                            s.Send(New Byte() {z(0), z(1), 0, 0, 0, d.Length + 3, z(6), z(7), d.Length}.Concat(d).ToArray())
-                        Loop
-                    End Using
+                    Do
+                        Dim s As Net.Sockets.Socket = lsn.AcceptSocket()
+                        linki.Add(s)
+                        Dim obsluga As New Threading.Thread(
+                            Sub()
+                                Dim z(dl - 1) As Byte
+                                Try
+                                    Do While s.Receive(z) = dl
+                                        s.Send(odpowiedz(z))
+                                    Loop
+                                Catch ex As Exception
+                                End Try
+                                s.Close()
+                            End Sub)
+                        obsluga.IsBackground = True
+                        obsluga.Start()
+                    Loop
                 Catch ex As Exception
                 End Try
             End Sub)
@@ -117,18 +144,29 @@ Public Class PanelTests
         Return lsn
     End Function
 
+    ' The device goes away: no more connections, and its links drop.
+    Private Sub Wylacz(ByVal dev() As Net.Sockets.TcpListener)
+        Array.ForEach(dev, Sub(l) l.Stop())
+        linki.ForEach(Sub(s) s.Close())
+    End Sub
+
+    ' The panel, bound to the device, starts its readings and shows channel 1.
+    Private Function Polacz(ByVal wartosc As Byte) As Net.Sockets.TcpListener()
+        p.wlDicPing = New Dictionary(Of String, String) From {{"00:1A:2B:3C:4D:5E", "127.0.0.5"}}
+        p.wlIdaOdczyty = True
+        Dim dev = Urzadzenie(wartosc)
+        p.wlReadOuts = Now
+        Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 20.9"))
+        Return dev
+    End Function
+
     <Fact>
     Public Sub LostDeviceShowsTheOverlayWithItsReasonAndItsValuesOnceBack()
         Dim nakladka As Panel = Pole(p, "Panel6")
-        p.wlDicPing = New Dictionary(Of String, String) From {{"00:1A:2B:3C:4D:5E", "127.0.0.5"}}
-        p.wlIdaOdczyty = True
-        Dim dev = Urzadzenie(209)
-        p.wlReadOuts = Now
-        Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 20.9"))
+        Dim dev = Polacz(209)
 
         ' The device goes: the link drops, the reconnect is refused and says so in a message box.
-        dev.Stop()
-        klient.Close()
+        Wylacz(dev)
         Dim okno As Form = Nothing
         Assert.True(Czekaj(Function()
                                okno = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(o) o IsNot f)
@@ -142,7 +180,60 @@ Public Class PanelTests
         p.wlReadOuts = Now
         Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 21.0" And Not nakladka.Visible))
         p.rozl()
-        dev.Stop()
+        Wylacz(dev)
+    End Sub
+
+    ''' <summary>
+    ''' The Settings button opens and closes the settings; Save, answered Yes, writes the relay
+    ''' modes into byte 2 of CPU pages 7 and 9 (the rest as read) and the levels into pages 6 and 8,
+    ''' low byte first.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsOpenAndCloseAndSaveWritesTheRelayPages()
+        strony(7) = {1, 85, 3, 4}
+        strony(9) = {5, 0, 7, 8}
+        Dim dev = Polacz(209)
+        Dim r1 As ComboBox = Pole(p, "cboR1Mode"), r2 As ComboBox = Pole(p, "cboR2Mode")
+        ' The connection reads the relay modes from the pages last.
+        Assert.True(Czekaj(Function() r1.SelectedIndex = 1 And r2.SelectedIndex = 0))
+        Dim ustawienia As Button = Pole(p, "Button2"), panel2 As Panel = Pole(p, "Panel2")
+        ustawienia.PerformClick()
+        Assert.True(panel2.Visible)
+        Assert.Equal("Close", ustawienia.Text)
+
+        r1.SelectedIndex = 0
+        r2.SelectedIndex = 1
+        For Each n In {(1, 1000), (2, 2), (4, 300), (3, 4)}
+            CType(Pole(p, "NumericUpDown" & n.Item1), NumericUpDown).Value = n.Item2
+        Next
+        Using Odpowiadaj(DialogResult.Yes)
+            CType(Pole(p, "Button4"), Button).PerformClick()
+        End Using
+        Assert.Equal({"2,0,232,3", "1,0,3,4", "4,0,44,1", "5,85,7,8"}, {6, 7, 8, 9}.Select(Function(n) String.Join(",", strony(n))))
+
+        ustawienia.PerformClick()
+        Assert.False(panel2.Visible)
+        Assert.Equal("Settings", ustawienia.Text)
+        p.rozl()
+        Wylacz(dev)
+    End Sub
+
+    ''' <summary>
+    ''' Set puts the edited label on the panel; a column unticked after a right-click on a grid is
+    ''' hidden and drops out of the grid's visibility mask.
+    ''' </summary>
+    <Fact>
+    Public Sub LabelIsSetAndAnUntickedColumnIsHidden()
+        CType(Pole(p, "txtEtykietaEdit"), TextBox).Text = "Boiler"
+        Wywolaj(p, "Button3_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Boiler", Tekst(p, "lblEtykieta"))
+
+        Dim grid As DataGridView = Pole(p, "Grid0")
+        Wywolaj(p, "Grid_MouseDown", grid, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        CType(CType(Pole(p, "Panel7"), Panel).Controls("VALUE_3"), CheckBox).Checked = False
+        Assert.False(grid.Columns("VALUE_3").Visible)
+        Assert.Equal(0, p.intVisibleG0 >> grid.Columns("VALUE_3").Index And 1)
+        Assert.Equal(1, p.intVisibleG0 >> grid.Columns("VALUE_4").Index And 1)
     End Sub
 
     <Fact>

@@ -25,6 +25,17 @@ Friend Module Priv
         Return CType(Pole(o, name), Control).Text
     End Function
 
+    ' A form timer that answers the next message box as the user would.
+    Function Odpowiadaj(ByVal wynik As DialogResult) As Timer
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim okno As Form = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(o) o.Modal)
+                               If okno IsNot Nothing Then okno.DialogResult = wynik
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
     Function Czekaj(ByVal warunek As Func(Of Boolean)) As Boolean
         Dim sw As Stopwatch = Stopwatch.StartNew()
         Do Until warunek()
