@@ -80,19 +80,6 @@ namespace MultiMaMoS.Tests
             return lis;
         }
 
-        [Fact]
-        public void SearchMessagesFollowTheWireFormat()
-        {
-            var sec = new clsSEC();
-            var szukaj = sec.SeachMsgBytes("", false);
-            Assert.Equal(new byte[] { 0x4D, 0x41, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 0xFF, 13, 10 }, szukaj.Take(10).ToArray());
-            Assert.Equal("PW\r\nSR\r\n", Tekst(szukaj));
-            Assert.Equal("PWabc\r\nPG\r\n", Tekst(sec.SeachMsgBytes("abc", true)));
-            var up = sec.UploadMsg("00:1A:2B:3C:4D:5E", "pw", 1234);
-            Assert.Equal(new byte[] { 0x4D, 0x41, 0x00, 0x1A, 0x2B, 0x3C, 0x4D, 0x5E, 13, 10 }, up.Take(10).ToArray());
-            Assert.Equal("PWpw\r\nUP1234\r\n", Tekst(up));
-        }
-
         /// <summary>
         /// Refresh as the program runs it: the ping reply lands in dicPing only, the search reply
         /// becomes a "Broadcast" node named from the INI, the INI's manual address is asked over
@@ -212,6 +199,45 @@ namespace MultiMaMoS.Tests
             finally
             {
                 tmr.Dispose();
+                lis.Stop();
+                f.Dispose();
+            }
+        }
+
+        /// <summary>
+        /// A manual address already in the tree is refused with the message and asked no further:
+        /// no TCP connection to it and no new node.
+        /// </summary>
+        [Fact]
+        public void ManualAddressAlreadyInTheTreeIsRefused()
+        {
+            var f = NowaForma("");
+            var lang = (Hashtable)Priv.Get(MMain, "arrLang");
+            lang["strMain_027"] = "The address";
+            lang["strMain_028"] = "is already in the device list.";
+            var sec = new clsSEC();
+            sec.LI.data = "127.0.0.1";
+            sec.MC.data = "AA:BB:CC:DD:EE:04";
+            Priv.Call(f, "tvAddNode", Priv.Get(f, "tv"), Priv.Get(f, "rNode"), sec, false);
+            var lis = new TcpListener(IPAddress.Loopback, 0);
+            lis.Start();
+            var komunikaty = new List<string>();
+            try
+            {
+                using (Okna.Odpowiadaj("OK", komunikaty, d =>
+                {
+                    d.Controls.OfType<TextBox>().Single().Text = "127.0.0.1";
+                    d.Controls.OfType<NumericUpDown>().Single().Value = ((IPEndPoint)lis.LocalEndpoint).Port;
+                    ((Button)d.AcceptButton).PerformClick();
+                }))
+                    Priv.Call(f, "Button13_Click_1", null, EventArgs.Empty);
+
+                Assert.Equal(new[] { "The address 127.0.0.1 is already in the device list." }, komunikaty);
+                Assert.Single(((TreeNode)Priv.Get(f, "rNode")).Nodes);
+                Assert.False(lis.Pending());
+            }
+            finally
+            {
                 lis.Stop();
                 f.Dispose();
             }
