@@ -1,6 +1,7 @@
 using ClosedXML.Excel;
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.IO;
 using System.Threading;
 using System.Windows.Forms;
@@ -44,6 +45,15 @@ namespace MultiMaMoS.Tests
         static void Tik(Form1 f) => Priv.Call(f, "tmrOdczyty_Tick", f, EventArgs.Empty);
 
         static string Plik(string s) => s.Replace('\\', Path.DirectorySeparatorChar);
+
+        /// <summary>The folder dialog: chooses folder and presses OK.</summary>
+        static Action<Form> WybierzFolder(string folder) => d =>
+        {
+            ((FolderBrowserDialog)Priv.Get(d, "owner")).SelectedPath = folder;
+            Okna.Nacisnij(d, "OK");
+        };
+
+        static string LastExportFolder() => (string)Priv.Call(typeof(Form1).Assembly.GetType("MultiMaMoS.modINI"), "ReadIni", "MainSettings", "LastExportFolder", Priv.Get(MMain, "StrPlikIni"), "?");
 
         [Fact]
         public void TickWritesOneRecordOnlyWhenAPanelAnsweredAndExportFillsTheSheets()
@@ -157,6 +167,113 @@ namespace MultiMaMoS.Tests
             Assert.Equal(new[] { "---", "127.0.0.12", "127.0.0.12", "127.0.0.11" }, Array.ConvertAll(panele, p => ((UserControl1)Priv.Get(f, p)).wlIpAddress));
             var ini = typeof(Form1).Assembly.GetType("MultiMaMoS.modINI");
             Assert.NotEqual("?", Priv.Call(ini, "ReadIni", "02:00:00:00:00:11", "LastUsedOn", Priv.Get(MMain, "StrPlikIni"), "?"));
+        }
+
+        /// <summary>
+        /// Export: today's log goes as .xlsx into the folder chosen in the folder dialog ("No" to
+        /// opening it), the time-stamped copy is removed and the folder is remembered in the INI.
+        /// </summary>
+        [Fact]
+        public void ExportPutsTodaysLogIntoTheChosenFolderAndRemembersIt()
+        {
+            var f = NowaForma(out var dok);
+            Priv.Call(f, "UserControl11_PrzyszlyWynikiBin", Wynik(), EventArgs.Empty);
+            Tik(f);
+            string cel = Directory.CreateDirectory(Path.Combine(dok, "eksport")).FullName;
+            using (Okna.Odpowiadaj("No", new List<string>(), WybierzFolder(cel)))
+                Priv.Call(f, "Button8_Click", f, EventArgs.Empty);
+
+            string xlsx = Assert.Single(Directory.GetFiles(cel, DateTime.Now.ToString("yyyy-MM-dd") + "_*.xlsx"));
+            using (var wb = new XLWorkbook(xlsx))
+                Assert.Equal("O2", wb.Worksheet("MaMoS #1").Cell(3, 2).GetString());
+            Assert.Empty(Directory.GetFiles(Plik((string)Priv.Get(MMain, "strXLSXFolder"))));
+            Assert.Equal(cel + "\\", LastExportFolder());
+        }
+
+        /// <summary>
+        /// View archive files: the file dialog offers the language's archive filter; a chosen file
+        /// that does not exist gives the message.
+        /// </summary>
+        [Fact]
+        public void ArchiveDialogOffersArchiveFilesAndAMissingFileGivesTheMessage()
+        {
+            var f = NowaForma(out var dok);
+            var lang = (Hashtable)Priv.Get(MMain, "arrLang");
+            lang["strMain_011"] = "Excel files (*.xlsx)|*.xlsx";
+            lang["strMain_014"] = "File not found:";
+            string brak = Path.Combine(dok, "brak.xlsx"), filtr = null;
+            var komunikaty = new List<string>();
+            using (Okna.Odpowiadaj("OK", komunikaty, d =>
+            {
+                var dialog = (OpenFileDialog)Priv.Get(d, "owner");
+                filtr = dialog.Filter;
+                dialog.FileName = brak;
+                d.DialogResult = DialogResult.OK;
+            }))
+                Priv.Call(f, "Button7_Click", f, EventArgs.Empty);
+
+            Assert.Equal("Excel files (*.xlsx)|*.xlsx", filtr);
+            Assert.Equal(new[] { "File not found: " + brak }, komunikaty);
+        }
+
+        /// <summary>Clear today's records: "No" keeps today's log, "Yes" deletes it.</summary>
+        [Fact]
+        public void ClearDeletesTodaysLogOnlyOnYes()
+        {
+            var f = NowaForma(out var dok);
+            string log = Plik((string)Priv.Get(MMain, "StrXLSXplik"));
+            Priv.Call(f, "UserControl11_PrzyszlyWynikiBin", Wynik(), EventArgs.Empty);
+            Tik(f);
+            foreach (var odpowiedz in new[] { "No", "Yes" })
+            {
+                using (Okna.Odpowiadaj(odpowiedz, new List<string>()))
+                    Priv.Call(f, "Button9_Click", f, EventArgs.Empty);
+                Assert.Equal(odpowiedz == "No", File.Exists(log));
+            }
+        }
+
+        /// <summary>Change the export folder: the chosen folder shows in LblLastExportFolder and goes to the INI.</summary>
+        [Fact]
+        public void ChosenExportFolderShowsAndGoesToTheIni()
+        {
+            var f = NowaForma(out var dok);
+            string cel = Directory.CreateDirectory(Path.Combine(dok, "eksport")).FullName;
+            using (Okna.Odpowiadaj("OK", new List<string>(), WybierzFolder(cel)))
+                Priv.Call(f, "Button11_Click", f, EventArgs.Empty);
+
+            Assert.Equal(cel, ((Label)Priv.Get(f, "LblLastExportFolder")).Text);
+            Assert.Equal(cel, LastExportFolder());
+        }
+
+        /// <summary>
+        /// Autostart: Form1_Load reads "autostart" from Environment.GetCommandLineArgs() and then
+        /// enables tmrAutostart and Timer2. tmrAutostart waits for the end of discovery
+        /// (bolPierwszyEtap, set by OznaczUzywane) and then binds the panels in the main view;
+        /// Timer2 starts the readings.
+        /// </summary>
+        [Fact]
+        public void AutostartContinuesWhenDiscoveryEndsAndStartsTheReadings()
+        {
+            var f = NowaForma(out var dok);
+            var sec = new clsSEC();
+            sec.LI.data = "127.0.0.11";
+            sec.MC.data = "02:00:00:00:00:11";
+            Priv.Call(f, "tvAddNode", Priv.Get(f, "tv"), Priv.Get(f, "rNode"), sec, false);
+            Priv.Set(MMain, "MAC1", sec.MC.data);
+            var panel = (UserControl1)Priv.Get(f, "UserControl11");
+            using (Okna.Odpowiadaj("No", new List<string>()))
+            {
+                Priv.Call(f, "tmrAutostart_Tick", f, EventArgs.Empty);
+                Assert.NotEqual("127.0.0.11", panel.wlIpAddress);
+                Priv.Set(f, "bolPierwszyEtap", true);
+                Priv.Call(f, "tmrAutostart_Tick", f, EventArgs.Empty);
+                Assert.Equal("127.0.0.11", panel.wlIpAddress);
+
+                Priv.Call(f, "Timer2_Tick", f, EventArgs.Empty);
+                Assert.True(((System.Windows.Forms.Timer)Priv.Get(f, "tmrOdczyty")).Enabled);
+                Assert.True(panel.wlIdaOdczyty);
+            }
+            f.Dispose();
         }
     }
 }
