@@ -69,7 +69,6 @@ namespace MultiMaMoS
             modINI.WriteIni("MainSettings", "intPeriod", Conversions.ToString(mMain.intPeriod), mMain.StrPlikIni);
             modINI.WriteIni("MainSettings", "MaxLines", Conversions.ToString(mMain.MaxLines), mMain.StrPlikIni);
             modINI.WriteIni("MainSettings", "NetworkInterfaceIndex", Conversions.ToString(modINI.NetworkInterfaceIndex), mMain.StrPlikIni);
-            modINI.WriteIni("MainSettings", "LastExportFolder", mMain.LastExportFolder, mMain.StrPlikIni);
         }
     }
 }

@@ -171,7 +171,8 @@ namespace MultiMaMoS.Tests
 
         /// <summary>
         /// Export: today's log goes as .xlsx into the folder chosen in the folder dialog ("No" to
-        /// opening it), the time-stamped copy is removed and the folder is remembered in the INI.
+        /// opening it), the time-stamped copy is removed and the folder is remembered in the INI, also
+        /// after closing.
         /// </summary>
         [Fact]
         public void ExportPutsTodaysLogIntoTheChosenFolderAndRemembersIt()
@@ -187,6 +188,8 @@ namespace MultiMaMoS.Tests
             using (var wb = new XLWorkbook(xlsx))
                 Assert.Equal("O2", wb.Worksheet("MaMoS #1").Cell(3, 2).GetString());
             Assert.Empty(Directory.GetFiles(Plik((string)Priv.Get(MMain, "strXLSXFolder"))));
+            // Closing keeps it for the next start.
+            Priv.Call(f, "Form1_Closing", f, new System.ComponentModel.CancelEventArgs());
             Assert.Equal(cel + "\\", LastExportFolder());
         }
 

@@ -72,7 +72,6 @@ namespace MultiMaMoS.Tests
                 Priv.Set(MAIN, "intPeriod", 30);
                 Priv.Set(MAIN, "MaxLines", 200);
                 Priv.Set(INI, "NetworkInterfaceIndex", 1);
-                Priv.Set(MAIN, "LastExportFolder", @"C:\out");
                 Priv.Call(f, "Form1_Closing", f, new System.ComponentModel.CancelEventArgs());
             }
             Priv.Set(MAIN, "MAC2", "");
@@ -86,7 +85,6 @@ namespace MultiMaMoS.Tests
             Assert.Equal(30, Priv.Get(MAIN, "intPeriod"));
             Assert.Equal(200, Priv.Get(MAIN, "MaxLines"));
             Assert.Equal(1, Priv.Get(INI, "NetworkInterfaceIndex"));
-            Assert.Equal(@"C:\out", Priv.Get(MAIN, "LastExportFolder"));
             Assert.Equal("5", Read("CTR12Visible", "intVisibleG3", Ini));
             Assert.Equal("Boiler [2]", Read("00:11:22:AA:BB:CC", "DeviceName", Ini));
             Assert.Equal("none", Read("FF:FF:FF:FF:FF:FF", "DeviceName", Ini, "none"));   // unassigned panels name nothing
