@@ -121,7 +121,9 @@ Public Class PanelTests
                 Try
                     Do
                         Dim s As Net.Sockets.Socket = lsn.AcceptSocket()
-                        linki.Add(s)
+                        SyncLock linki
+                            linki.Add(s)
+                        End SyncLock
                         Dim obsluga As New Threading.Thread(
                             Sub()
                                 Dim z(dl - 1) As Byte
@@ -147,7 +149,9 @@ Public Class PanelTests
     ' The device goes away: no more connections, and its links drop.
     Private Sub Wylacz(ByVal dev() As Net.Sockets.TcpListener)
         Array.ForEach(dev, Sub(l) l.Stop())
-        linki.ForEach(Sub(s) s.Close())
+        SyncLock linki
+            linki.ForEach(Sub(s) s.Close())
+        End SyncLock
     End Sub
 
     ' The panel, bound to the device, starts its readings and shows channel 1.
