@@ -482,13 +482,13 @@ namespace MultiMaMoS
             else
 
             {
-                // Only the first node whose text equals the MAC is removed. The loop breaks at
-                // once because removing from the collection during foreach would invalidate the
-                // enumerator.
+                // Only the first node whose MAC child (node 1) equals the MAC is removed. The loop
+                // breaks at once because removing from the collection during foreach would
+                // invalidate the enumerator.
                 foreach (TreeNode nodes in pNode.Nodes)
                 {
                     // If Node Exists
-                    if (string.Compare(nodes.Text, nSec.MC.data, false) == 0)
+                    if (string.Compare(nodes.Nodes[1].Text, nSec.MC.data, false) == 0)
                     {
                         flgRepeat = true;
                         ct += 1;

@@ -402,7 +402,7 @@ namespace MultiMaMoS
                 if (Operators.CompareString(UserControl11.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl12.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl13.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl14.wlIpAddress, "---", false) == 0)
                 {
                     // Answering Yes opens the rescan window. Either answer leaves the timer off.
-                    if (Interaction.MsgBox(mMain.arrLang["strMain_006"], MsgBoxStyle.YesNo | MsgBoxStyle.Critical | MsgBoxStyle.Question, mMain.arrLang["strMain_007"]) == MsgBoxResult.Yes)
+                    if (Interaction.MsgBox(mMain.arrLang["strMain_006"], MsgBoxStyle.YesNo | MsgBoxStyle.Question, mMain.arrLang["strMain_007"]) == MsgBoxResult.Yes)
                     {
                         PokazOknoRescan();
                         return;
@@ -692,6 +692,7 @@ namespace MultiMaMoS
 
             catch (Exception ex)
             {
+                Cursor = Cursors.Default;
                 Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation);
             }
         }

@@ -427,7 +427,11 @@ namespace MultiMaMoS
                 }
 
                 if (FolderBrowserDialog1.ShowDialog() != DialogResult.OK)
+                {
+                    // The time-stamped copy made for this export is not left behind.
+                    File.Delete(Fdst3);
                     return;
+                }
                 string strFodler = FolderBrowserDialog1.SelectedPath;
                 if (Operators.CompareString(strFodler, "", false) == 0)
                     return;
@@ -450,6 +454,7 @@ namespace MultiMaMoS
             }
             catch (Exception ex)
             {
+                Cursor = Cursors.Default;
                 Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_018"]));
             }
         }

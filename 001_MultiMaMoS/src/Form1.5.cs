@@ -52,6 +52,7 @@ namespace MultiMaMoS
             string FileName;
             StreamReader SourceStream;
             char[] TextData;
+            int Przeczytane;
             FileName = "TestFile1.txt";
             SourceStream = new StreamReader(FileName);
                 try
@@ -59,16 +60,16 @@ namespace MultiMaMoS
                     // Sizes the buffer to the stream length; "- 1 + 1" cancels out, so a 120-byte
                     // file gives 120 chars.
                     TextData = new char[(int)SourceStream.BaseStream.Length - 1 + 1];
-                    await SourceStream.ReadAsync(TextData, 0, (int)SourceStream.BaseStream.Length);
+                    Przeczytane = await SourceStream.ReadAsync(TextData, 0, (int)SourceStream.BaseStream.Length);
                 }
                 finally
                 {
                     if (SourceStream != null)
                         ((IDisposable)SourceStream).Dispose();
                 }
-            // Runs after the finally block, so the reader is already disposed and only the filled
-            // buffer is used.
-            Console.WriteLine(new string(TextData));
+            // Runs after the finally block, so the reader is already disposed and only the chars
+            // read are used: multi-byte characters make fewer chars than the file has bytes.
+            Console.WriteLine(new string(TextData, 0, Przeczytane));
         }
 
     }

@@ -95,7 +95,7 @@ namespace MultiMaMoS
 			//
 			//SaveFileDialog1
 			//
-			this.SaveFileDialog1.CheckFileExists = true;
+			this.SaveFileDialog1.CheckFileExists = false;
 			//
 			//tv
 			//

@@ -79,14 +79,16 @@ namespace MultiMaMoS
         /// </summary>
         public static void PobierzPomiary(string plikin, string plik)
         {
-            XLWorkbook skoroszyt = new XLWorkbook(plik);
+            // Each using declaration closes its file when the method ends, also after a throw, so a
+            // partial record or a failed cell write does not leave the log locked.
+            using XLWorkbook skoroszyt = new XLWorkbook(plik);
             IXLWorksheet arkusz = skoroszyt.Worksheet("MaMoS #1");
             // The row where this import starts, taken from sheet 1; the per-sheet header names are
             // later written on this same row number in every sheet.
             int wierszStart = ((IXLRangeBase)arkusz.Column(1)).LastCellUsed().Address.RowNumber + 1;
 
-            FileStream strumien = new FileStream(plikin, FileMode.Open, FileAccess.Read);
-            BinaryReader czytnik = new BinaryReader(strumien);
+            using FileStream strumien = new FileStream(plikin, FileMode.Open, FileAccess.Read);
+            using BinaryReader czytnik = new BinaryReader(strumien);
             czytnik.BaseStream.Seek(0L, SeekOrigin.Begin);
             byte nrArkusza = 0;
 

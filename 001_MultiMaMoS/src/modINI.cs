@@ -124,6 +124,9 @@ namespace MultiMaMoS
                 catch (Exception ex)
                 {
                     ProjectData.SetProjectError(ex);
+                    // A failed write still releases the file, so later calls can open it again;
+                    // releasing may fail the same way and is then not reported twice.
+                    try { oFileStream?.Dispose(); } catch (Exception) { }
                     functionReturnValue = false;
                     ProjectData.ClearProjectError();
                 }

@@ -81,9 +81,10 @@ namespace MultiMaMoS.Tests
         }
 
         /// <summary>
-        /// Refresh as the program runs it: the ping reply lands in dicPing only, the search reply
-        /// becomes a "Broadcast" node named from the INI, the INI's manual address is asked over
-        /// TCP and added as "Manual", and the device never used is marked pink.
+        /// Refresh as the program runs it: the ping reply lands in dicPing only, the search reply,
+        /// even when it comes twice, becomes one "Broadcast" node named from the INI, the INI's
+        /// manual address is asked over TCP and added as "Manual", and the device never used is
+        /// marked pink.
         /// </summary>
         [Fact]
         public void RefreshPingsSearchesAndAsksManualAddresses()
@@ -101,6 +102,8 @@ namespace MultiMaMoS.Tests
                         var zap = Tekst(dev.Receive(ref od));
                         lock (odebrane) odebrane.Add(zap);
                         var r = Odpowiedz("AA:BB:CC:DD:EE:01", "127.0.0.1", zap.EndsWith("SR\r\n"));
+                        // Twice, as over two adapters: the device stays one node.
+                        dev.Send(r, r.Length, od);
                         dev.Send(r, r.Length, od);
                     }
                 }

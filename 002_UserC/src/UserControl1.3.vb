@@ -39,12 +39,13 @@ Partial Public Class UserControl1
     End Sub
     ''' <summary>
     ''' Runs on a worker thread, so every control is reached through Invoke. bolProbaLaczenia stays
-    ''' True until subConnect clears it.
+    ''' True until subConnect clears it, or the device is found missing.
     ''' </summary>
     Private Sub laczymy_th()
         bolProbaLaczenia = True
         fnPierwszyPing()
         If bolBrakWSieci Then
+            bolProbaLaczenia = False
             strAlarm = "Disconnected"
             ClearDisplays()
             lblErr.Invoke(Sub() lblErr.Text = arrLang.Item("strUnit_015"))
@@ -82,8 +83,9 @@ Partial Public Class UserControl1
                 bolBrakWSieci = True
                 Return False
             End If
-            If dicPing.ContainsKey(lblMAC.Text) Then
-                txtIP.Invoke(Sub() txtIP.Text = dicPing(lblMAC.Text))
+            Dim strMAC As String = lblMAC.Invoke(Function() lblMAC.Text)
+            If dicPing.ContainsKey(strMAC) Then
+                txtIP.Invoke(Sub() txtIP.Text = dicPing(strMAC))
                 bolBrakWSieci = False
                 Return True
             Else
@@ -92,6 +94,7 @@ Partial Public Class UserControl1
             End If
 
         Catch ex As Exception 'jesli sie nie powiodła operacja ping, to nie wiemy co będzie z polem tekstowym
+            bolBrakWSieci = True
         End Try
     End Function
 
@@ -124,21 +127,22 @@ Partial Public Class UserControl1
     Public Sub subConnect()
         Dim oldCmd As Boolean
         Try
-            Label6.Text = Now
-            label1.Text = 0
-            StrIpAddress = txtIP.Text
+            ' A worker thread: the controls are reached through Invoke, and the address is read once.
+            Label6.Invoke(Sub() Label6.Text = Now)
+            label1.Invoke(Sub() label1.Text = 0)
+            StrIpAddress = txtIP.Invoke(Function() txtIP.Text)
 
 
             ' Three cases. With no network and an existing master, it disconnects. With an
             ' existing master whose tcpAsyCl is Nothing, both masters are rebuilt. With no master
             ' and a reachable address, a Modbus master is built on port 502. An existing master
             ' with a live tcpAsyCl is left untouched.
-            If bolBrakWSieci And Not IsNothing(MBmaster) And txtIP.Text <> "---" Then
+            If bolBrakWSieci And Not IsNothing(MBmaster) And StrIpAddress <> "---" Then
                 rozl()
             ElseIf Not IsNothing(MBmaster) Then
                 If IsNothing(MBmaster.tcpAsyCl) Then
                     MBmaster = Nothing
-                    MBmaster = New Master(txtIP.Text, 502)
+                    MBmaster = New Master(StrIpAddress, 502)
                     Thread.Sleep(50)
                     Dim bbb As String
                     bbb = MBmaster.tcpAsyCl.Handle.ToString
@@ -147,8 +151,9 @@ Partial Public Class UserControl1
                     AddHandler MBmaster.OnResponseData, New Master.ResponseData(AddressOf MBmaster_OnResponseData)
                     AddHandler MBmaster.OnException, New Master.ExceptionData(AddressOf MBmaster_OnException)
                     AddHandler MBmaster.OnReconnect, New Master.ExceptionReconnect(AddressOf MBmaster_OnReconnect)
+                    If CLmaster IsNot Nothing Then CLmaster.disconnect()
                     CLmaster = Nothing
-                    CLmaster = New Master(txtIP.Text, 5000)
+                    CLmaster = New Master(StrIpAddress, 5000)
                     Thread.Sleep(50)
                     AddHandler CLmaster.OnResponseCPUData, New Master.ResponseCPUData(AddressOf CLmaster_OnResponseCPUData)
                     AddHandler CLmaster.OnException, New Master.ExceptionData(AddressOf CLmaster_OnException)
@@ -161,10 +166,10 @@ Partial Public Class UserControl1
                     Pomiary_th()
                     bolProbaLaczenia = False
                 End If
-            ElseIf Not bolBrakWSieci And IsNothing(MBmaster) And txtIP.Text <> "---" Then
+            ElseIf Not bolBrakWSieci And IsNothing(MBmaster) And StrIpAddress <> "---" Then
 
                 MBmaster = Nothing
-                MBmaster = New Master(txtIP.Text, 502)
+                MBmaster = New Master(StrIpAddress, 502)
                 Thread.Sleep(50)
                 Dim bbb As String
                 bbb = MBmaster.tcpAsyCl.Handle.ToString
@@ -189,6 +194,7 @@ Partial Public Class UserControl1
             End If
             ' oldCmd False means the connection steps finished without an exception. The Finally
             ' below uses it to show or hide the error panel and to set the alarm text.
+            bolProbaLaczenia = False
             oldCmd = False
             strAlarm = ""
         Catch ex As SystemException
@@ -206,8 +212,9 @@ Partial Public Class UserControl1
         ' Any exception marks the CPU as missing, and subBrakCPU runs in Finally either way, so
         ' the overlay always matches the outcome.
         Try
+            If CLmaster IsNot Nothing Then CLmaster.disconnect()
             CLmaster = Nothing
-            CLmaster = New Master(txtIP.Text, 5000)
+            CLmaster = New Master(StrIpAddress, 5000)
             Thread.Sleep(50)
             AddHandler CLmaster.OnResponseCPUData, New Master.ResponseCPUData(AddressOf CLmaster_OnResponseCPUData)
             AddHandler CLmaster.OnException, New Master.ExceptionData(AddressOf CLmaster_OnException)

@@ -324,8 +324,9 @@ Partial Public Class UserControl1
         Try
 
             ' 502 is the standard Modbus TCP port; the second connection on port 5000 carries the
-            ' CPU requests.
-            MBmaster = New Master(txtIP.Text, 502)
+            ' CPU requests. This runs on the master's thread, so the address in use is taken from
+            ' StrIpAddress, not from txtIP.
+            MBmaster = New Master(StrIpAddress, 502)
 
             Thread.Sleep(50)
 
@@ -348,7 +349,7 @@ Partial Public Class UserControl1
 
             CLmaster = Nothing
 
-            CLmaster = New Master(txtIP.Text, 5000)
+            CLmaster = New Master(StrIpAddress, 5000)
 
             Thread.Sleep(50)
 
@@ -535,7 +536,8 @@ Partial Public Class UserControl1
     End Sub
 
 
-    Private Sub ShowAsDI(ByVal sender As Object, ByVal e As System.EventArgs) Handles radChar.CheckedChanged, radWord.CheckedChanged, radBytes.CheckedChanged, radBits.CheckedChanged
+    ' Only a discrete-input reply calls this: the display radios would hand it other replies' bytes.
+    Private Sub ShowAsDI(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If TypeOf sender Is RadioButton Then
             Dim rad As RadioButton

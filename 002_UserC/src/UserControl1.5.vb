@@ -322,7 +322,7 @@ Partial Public Class UserControl1
         lblStatus.Invoke(Sub() lblStatus.Text = DecodeMamosStatus(tblIR(83)))
 
 
-        If bits.Count >= 2 Then
+        If bits.Count >= 3 Then
 
             Panel11.Invoke(Sub() Panel11.BackColor = IIf(bits(0) = True, Color.Red, Color.Black))
             Panel12.Invoke(Sub() Panel12.BackColor = IIf(bits(1) = True, Color.Red, Color.Black))
@@ -370,6 +370,8 @@ Partial Public Class UserControl1
                 Grid0.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWGoreBack
             ElseIf lblVal1.ForeColor = KolorPrzekroczeniaWDolFront Then
                 Grid0.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWDolBack
+            Else
+                Grid0.Rows(0).Cells("VALUE_4").Style.BackColor = Color.Empty
             End If
 
 
@@ -389,6 +391,8 @@ Partial Public Class UserControl1
                 Grid1.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWGoreBack
             ElseIf lblVal2.ForeColor = KolorPrzekroczeniaWDolFront Then
                 Grid1.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWDolBack
+            Else
+                Grid1.Rows(0).Cells("VALUE_4").Style.BackColor = Color.Empty
             End If
 
             Grid1.Rows(0).Cells("VALUE_5").Value = lblUnit2.Text
@@ -407,6 +411,8 @@ Partial Public Class UserControl1
                 Grid2.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWGoreBack
             ElseIf lblVal3.ForeColor = KolorPrzekroczeniaWDolFront Then
                 Grid2.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWDolBack
+            Else
+                Grid2.Rows(0).Cells("VALUE_4").Style.BackColor = Color.Empty
             End If
 
             Grid2.Rows(0).Cells("VALUE_5").Value = lblUnit3.Text
@@ -425,6 +431,8 @@ Partial Public Class UserControl1
                 Grid3.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWGoreBack
             ElseIf lblVal4.ForeColor = KolorPrzekroczeniaWDolFront Then
                 Grid3.Rows(0).Cells("VALUE_4").Style.BackColor = KolorPrzekroczeniaWDolBack
+            Else
+                Grid3.Rows(0).Cells("VALUE_4").Style.BackColor = Color.Empty
             End If
 
             Grid3.Rows(0).Cells("VALUE_5").Value = lblUnit4.Text
@@ -526,8 +534,11 @@ Partial Public Class UserControl1
 
     Private Sub ResizeData()
 
-        ' The boxes are rebuilt from scratch on every resize, and labData and txtData end up
-        ' holding the last pair created.
+        ' The boxes are rebuilt from scratch on every resize, the old ones disposed, and labData
+        ' and txtData end up holding the last pair created.
+        For Each c As Control In grpData.Controls.Cast(Of Control).ToArray()
+            c.Dispose()
+        Next
         grpData.Controls.Clear()
 
         Dim TagNr = 0

@@ -89,12 +89,16 @@ Partial Public Class UserControl1
     Private Sub btnReadInpReg_Click(sender As Object, e As EventArgs) Handles btnReadInpReg.Click
 
         Dim funcCode As UInt16 = 4 ' ' Read Input Registers.  
-        ' Convert.ToByte limits the unit and size to 0..255 and throws on anything else. The
-        ' exception is not caught in this handler.
-        Dim unit As Byte = Convert.ToByte(txtUnit.Text)
-        Dim adr As UInt16 = ReadStartAdr()
-        Dim size As Byte = Convert.ToByte(txtSize.Text)
-        MBmaster.ReadInputRegister(funcCode, unit, adr, size)
+        ' Convert.ToByte limits the unit and size to 0..255 and throws on anything else; an empty
+        ' or non-numeric box gets the "only numbers" message.
+        Try
+            Dim unit As Byte = Convert.ToByte(txtUnit.Text)
+            Dim adr As UInt16 = ReadStartAdr()
+            Dim size As Byte = Convert.ToByte(txtSize.Text)
+            MBmaster.ReadInputRegister(funcCode, unit, adr, size)
+        Catch ex As FormatException
+            OnlyNumbersAllowed(ex.Message)
+        End Try
 
 
     End Sub
@@ -102,20 +106,28 @@ Partial Public Class UserControl1
     Private Sub btnReadDisInp_Click(sender As Object, e As EventArgs) Handles btnReadDisInp.Click
 
         Dim funcCode As UInt16 = 2 ' ' Read Discrete Inputs.  
-        Dim unit As Byte = Convert.ToByte(txtUnit.Text)
-        Dim adr As UInt16 = ReadStartAdr()
-        Dim size As Byte = Convert.ToByte(txtSize.Text)
-        MBmaster.ReadDiscreteInputs(funcCode, unit, adr, size)
+        Try
+            Dim unit As Byte = Convert.ToByte(txtUnit.Text)
+            Dim adr As UInt16 = ReadStartAdr()
+            Dim size As Byte = Convert.ToByte(txtSize.Text)
+            MBmaster.ReadDiscreteInputs(funcCode, unit, adr, size)
+        Catch ex As FormatException
+            OnlyNumbersAllowed(ex.Message)
+        End Try
 
     End Sub
 
     Private Sub btnReadCoils_Click(sender As Object, e As EventArgs) Handles btnReadCoils.Click
 
         Dim funcCode As UInt16 = 1 ' ' Read Coils.  
-        Dim unit As Byte = Convert.ToByte(txtUnit.Text)
-        Dim adr As UInt16 = ReadStartAdr()
-        Dim size As Byte = Convert.ToByte(txtSize.Text)
-        MBmaster.ReadCoils(funcCode, unit, adr, size)
+        Try
+            Dim unit As Byte = Convert.ToByte(txtUnit.Text)
+            Dim adr As UInt16 = ReadStartAdr()
+            Dim size As Byte = Convert.ToByte(txtSize.Text)
+            MBmaster.ReadCoils(funcCode, unit, adr, size)
+        Catch ex As FormatException
+            OnlyNumbersAllowed(ex.Message)
+        End Try
 
     End Sub
 
@@ -127,15 +139,16 @@ Partial Public Class UserControl1
             Me.Grid0.Invoke(Sub()
 
                                 ' Keeps each grid at no more than _MaxLines rows, with the newest
-                                ' at the top. The oldest row (the last index) is dropped before a
-                                ' new row is inserted at index 0. All four grids are trimmed
-                                ' together, so they must keep the same row count.
-                                If (Grid0.Rows.Count = _MaxLines) Then
+                                ' at the top. The oldest rows (from index _MaxLines - 1, also after
+                                ' MaxLines was lowered) are dropped before a new row is inserted at
+                                ' index 0. All four grids are trimmed together, so they must keep
+                                ' the same row count.
+                                While (Grid0.Rows.Count >= _MaxLines)
                                     Grid0.Rows.RemoveAt(_MaxLines - 1)
                                     Grid1.Rows.RemoveAt(_MaxLines - 1)
                                     Grid2.Rows.RemoveAt(_MaxLines - 1)
                                     Grid3.Rows.RemoveAt(_MaxLines - 1)
-                                End If
+                                End While
 
                                 Grid0.Rows.Insert(0)
                                 Grid1.Rows.Insert(0)
@@ -583,7 +596,7 @@ Partial Public Class UserControl1
             ' Exit For matters here. Removing a node while For Each is still enumerating Nodes
             ' would break the enumeration, so at most one matching child is removed.
             For Each Item As TreeNode In pNode.Nodes
-                If Item.Text = nSec.MC.data Then
+                If Item.Tag.MC.data = nSec.MC.data Then
                     bolJest = True
                     cnt += 1
                     pNode.Nodes.Remove(Item)
@@ -704,6 +717,7 @@ Partial Public Class UserControl1
 #End Region
 
     Protected Overridable Sub OnbtnOKClick(e As EventArgs)
+        RemoveHandler Me.seekMaMoS, AddressOf Me.btnOKClickHandler
         AddHandler Me.seekMaMoS, AddressOf Me.btnOKClickHandler
         RaiseEvent seekMaMoS(Me, e)
     End Sub

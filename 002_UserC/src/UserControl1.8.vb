@@ -56,8 +56,11 @@ Partial Public Class UserControl1
                     pnlTemp = Panel10
             End Select
 
-            ' The panel is rebuilt on every right-click, so earlier checkboxes are dropped instead
-            ' of stacking up.
+            ' The panel is rebuilt on every right-click, so earlier checkboxes are disposed and
+            ' dropped instead of stacking up.
+            For Each c As Control In pnlTemp.Controls.Cast(Of Control).ToArray()
+                c.Dispose()
+            Next
             pnlTemp.Controls.Clear()
 
             Dim intTop As Integer = 30

@@ -85,6 +85,12 @@ Public Class PanelTests
 
         ' Channel 5's name comes from the connection names once a reply has shown firmware;
         ' decimal places 255 multiply by ten.
+        ' Another display radio leaves the relay bits of the discrete-input reply as they were.
+        rekord = Nothing
+        CType(Pole(p, "radWord"), RadioButton).Checked = True
+        Assert.True(Czekaj(Function() rekord IsNot Nothing))
+        Assert.Equal(5 * 256 + 1, rekord.Vac01)
+
         p.wlDispl_1 = 4
         For Each nazwa In {"Q0", "PUMP01"}
             rekord = Nothing
@@ -183,6 +189,16 @@ Public Class PanelTests
         dev = Urzadzenie(210)
         p.wlReadOuts = Now
         Assert.True(Czekaj(Function() Tekst(p, "lblVal1") = " 21.0" And Not nakladka.Visible))
+
+        ' Connecting again closes the CPU link it replaces.
+        Dim cpu As Master = Nothing
+        Assert.True(Czekaj(Function()
+                               cpu = Pole(p, "CLmaster")
+                               Return cpu IsNot Nothing
+                           End Function))
+        p.wlConnect = True
+        Assert.True(Czekaj(Function() Pole(p, "CLmaster") IsNot cpu))
+        Assert.False(cpu.Connected)
         p.rozl()
         Wylacz(dev)
     End Sub
@@ -238,6 +254,19 @@ Public Class PanelTests
         Assert.False(grid.Columns("VALUE_3").Visible)
         Assert.Equal(0, p.intVisibleG0 >> grid.Columns("VALUE_3").Index And 1)
         Assert.Equal(1, p.intVisibleG0 >> grid.Columns("VALUE_4").Index And 1)
+    End Sub
+
+    ''' <summary>
+    ''' A device the search reports again stays one entry in the panel's own list, under its new
+    ''' address.
+    ''' </summary>
+    <Fact>
+    Public Sub DeviceReportedTwiceIsListedOnce()
+        For Each ip In {"127.0.0.11", "127.0.0.12"}
+            p.wlMamosList = New With {.MC = New With {.data = "02:00:00:00:00:11"}, .LI = New With {.data = ip}}
+        Next
+        Dim lista As TreeNode = Pole(p, "rNode")
+        Assert.Equal({"127.0.0.12"}, lista.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
     End Sub
 
     <Fact>
