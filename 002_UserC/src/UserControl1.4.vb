@@ -347,6 +347,7 @@ Partial Public Class UserControl1
 
             ' Odpytywanie złącza z CPU ----------------------------------------------
 
+            If CLmaster IsNot Nothing Then CLmaster.disconnect()
             CLmaster = Nothing
 
             CLmaster = New Master(StrIpAddress, 5000)
