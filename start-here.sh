@@ -26,4 +26,4 @@ ip netns exec "$NS" dotnet stubs/DeviceStandIn/bin/Debug/net10.0/DeviceStandIn.d
 STANDIN=$!
 trap 'kill $STANDIN' EXIT
 sleep 1
-ip netns exec "$NS" mono 001_MultiMaMoS/src/bin/Debug/net48/MultiMaMoS.exe "$@"
+ip netns exec "$NS" mono MultiMaMoS/src/bin/Debug/net48/MultiMaMoS.exe "$@"
