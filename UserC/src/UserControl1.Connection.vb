@@ -22,8 +22,6 @@ Partial Public Class UserControl1
                     Panel1.BackColor = Color.Black
                     btnConnect.Text = arrLang.Item("strUnit_007")
                 End If
-            Else
-
             End If
         End If
     End Sub
@@ -32,8 +30,7 @@ Partial Public Class UserControl1
         ' The address is read on the UI thread before the worker starts, so the ping uses this
         ' value.
         StrIpAddress = txtIP.Text
-        Dim thr As Thread
-        thr = New Thread(AddressOf laczymy_th)
+        Dim thr As New Thread(AddressOf laczymy_th)
         thr.Name = "laczymy_th"
         thr.Start()
     End Sub
@@ -56,11 +53,10 @@ Partial Public Class UserControl1
 
     Private Function MyPing() As Boolean
         Dim pinger As New clsPing
-        Dim lngPing As Long = 0
         pinger.TimeOut = 500
         pinger.DataSize = 32
         pinger.HostStr = Trim(StrIpAddress)
-        lngPing = pinger.Ping()
+        Dim lngPing As Long = pinger.Ping()
         ' Only -1 counts as unreachable; any other result, with a 500 ms timeout, is treated as
         ' reachable.
         If lngPing = -1 Then
@@ -118,14 +114,12 @@ Partial Public Class UserControl1
     End Sub
 
     Public Sub subLaczenieZMamosem()
-        Dim thr As Thread
-
-        thr = New Thread(AddressOf subConnect)
+        Dim thr As New Thread(AddressOf subConnect)
         thr.Name = "LaczenieZMamosem"
         thr.Start()
     End Sub
     Public Sub subConnect()
-        Dim oldCmd As Boolean
+        Dim bolBladLaczenia As Boolean
         Try
             ' A worker thread: the controls are reached through Invoke, and the address is read once.
             Label6.Invoke(Sub() Label6.Text = Now)
@@ -144,9 +138,8 @@ Partial Public Class UserControl1
                     MBmaster = Nothing
                     MBmaster = New Master(StrIpAddress, 502)
                     Thread.Sleep(50)
-                    Dim bbb As String
-                    bbb = MBmaster.tcpAsyCl.Handle.ToString
-                    label1.Invoke(Sub() label1.Text = bbb)
+                    Dim strHandle As String = MBmaster.tcpAsyCl.Handle.ToString
+                    label1.Invoke(Sub() label1.Text = strHandle)
 
                     AddHandler MBmaster.OnResponseData, New Master.ResponseData(AddressOf MBmaster_OnResponseData)
                     AddHandler MBmaster.OnException, New Master.ExceptionData(AddressOf MBmaster_OnException)
@@ -171,9 +164,8 @@ Partial Public Class UserControl1
                 MBmaster = Nothing
                 MBmaster = New Master(StrIpAddress, 502)
                 Thread.Sleep(50)
-                Dim bbb As String
-                bbb = MBmaster.tcpAsyCl.Handle.ToString
-                label1.Invoke(Sub() label1.Text = bbb)
+                Dim strHandle As String = MBmaster.tcpAsyCl.Handle.ToString
+                label1.Invoke(Sub() label1.Text = strHandle)
 
                 AddHandler MBmaster.OnResponseData, New Master.ResponseData(AddressOf MBmaster_OnResponseData)
                 AddHandler MBmaster.OnException, New Master.ExceptionData(AddressOf MBmaster_OnException)
@@ -192,19 +184,19 @@ Partial Public Class UserControl1
                 Pomiary_th()
                 bolProbaLaczenia = False
             End If
-            ' oldCmd False means the connection steps finished without an exception. The Finally
-            ' below uses it to show or hide the error panel and to set the alarm text.
+            ' bolBladLaczenia False means the connection steps finished without an exception. The
+            ' Finally below uses it to show or hide the error panel and to set the alarm text.
             bolProbaLaczenia = False
-            oldCmd = False
+            bolBladLaczenia = False
             strAlarm = ""
         Catch ex As SystemException
             bolIsConnected = False
             bolProbaLaczenia = False
             TextBox1.Invoke(Sub() TextBox1.Text = ex.Message)
-            oldCmd = True
+            bolBladLaczenia = True
         Finally
-            Panel6.Invoke(Sub() Panel6.Visible = oldCmd)
-            If oldCmd Then
+            Panel6.Invoke(Sub() Panel6.Visible = bolBladLaczenia)
+            If bolBladLaczenia Then
                 strAlarm = "Disconnected"
             End If
         End Try
@@ -301,9 +293,7 @@ Partial Public Class UserControl1
                 lblStatus.Invoke(Sub() lblStatus.Text = "---")
                 ' Grids and results are reset only while readings are active, and each grid must
                 ' already have row 0. VALUE_1 keeps the measurement number rather than "---".
-                If Not _readingsActive Then
-                Else
-
+                If _readingsActive Then
                     Grid0.Rows(0).Cells("VALUE_1").Value = NrPomiaru
                     Grid0.Rows(0).Cells("VALUE_2").Value = "---"
                     Grid0.Rows(0).Cells("VALUE_3").Value = "---"
