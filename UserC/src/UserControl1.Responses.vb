@@ -7,22 +7,13 @@ Partial Public Class UserControl1
     Private Sub subPrzygotujTabele()
 
         Dim i As Byte
-        Dim w0 As Integer
-        Dim w1 As Integer
-        Dim w2 As Integer
-        Dim w3 As Integer
-        Dim w4 As Integer
-        Dim w5 As Integer
-        Dim w6 As Integer
-
-
-        w0 = 40
-        w1 = 80
-        w2 = 60
-        w3 = 70
-        w4 = 50
-        w5 = 60
-        w6 = 30
+        Dim w0 As Integer = 40
+        Dim w1 As Integer = 80
+        Dim w2 As Integer = 60
+        Dim w3 As Integer = 70
+        Dim w4 As Integer = 50
+        Dim w5 As Integer = 60
+        Dim w6 As Integer = 30
 
         ' Clearing first keeps nine columns per grid when this runs again, and the name lookups
         ' below use these keys.
@@ -365,12 +356,12 @@ Partial Public Class UserControl1
             Pomiary_th()
             Thread.Sleep(1000)
             Pomiary_th()
-        Catch sex As SystemException
+        Catch ex As SystemException
 
             ' Only SystemException is caught; a failure clears both flags and shows the message.
             bolIsConnected = False
             bolProbaLaczenia = False
-            MessageBox.Show(sex.Message)
+            MessageBox.Show(ex.Message)
 
         End Try
 
@@ -541,8 +532,7 @@ Partial Public Class UserControl1
     Private Sub ShowAsDI(ByVal sender As Object, ByVal e As System.EventArgs)
 
         If TypeOf sender Is RadioButton Then
-            Dim rad As RadioButton
-            rad = CType(sender, RadioButton)
+            Dim rad As RadioButton = CType(sender, RadioButton)
 
 
             If rad.Checked = False Then
@@ -555,15 +545,11 @@ Partial Public Class UserControl1
         bolInputs = Not bolInputs
 
 
-        Dim i(0) As Integer
-        Dim s(0) As String
-
         If IsNothing(data) Then
             Exit Sub
         End If
 
-        Dim bytes As BitArray
-        bytes = New BitArray(data)
+        Dim bytes As New BitArray(data)
         ReDim bits(bytes.Count - 1)
         bytes.CopyTo(bits, 0)
 
@@ -629,12 +615,9 @@ Partial Public Class UserControl1
     End Sub
 
     Private Function Hex2Dec(ByVal hexstring As String) As UInt16
-        Dim StrResult As UInt16 = 0
-        hexstring = hexstring
         ' The "&H" prefix makes the conversion read hex: "1A" gives 26. Non-hex text raises
         ' InvalidCastException, and results above 65535 do not fit UInt16.
-        StrResult = CType("&H" & hexstring, Integer)
-        Return StrResult
+        Return CType("&H" & hexstring, Integer)
     End Function
     ''' <summary>
     ''' Packs the four displayed channels into WynikiBin. Each _Displ value must be 0 to 16, where
@@ -670,9 +653,7 @@ Partial Public Class UserControl1
 
         ' DP is a power of ten: Value 1234 with DP -2 gives 12.34, and DP 1 gives 12340. A
         ' non-numeric Value returns 0; DP is not checked.
-        Dim db As Double = Value * (10 ^ DP)
-
-        Return (db)
+        Return Value * (10 ^ DP)
 
     End Function
 
@@ -681,8 +662,7 @@ Partial Public Class UserControl1
         ' with no message and leaves the tables partly rebuilt.
         Try
             If TypeOf sender Is RadioButton Then
-                Dim rad As RadioButton
-                rad = CType(sender, RadioButton)
+                Dim rad As RadioButton = CType(sender, RadioButton)
 
 
                 ' A radio change fires for the button being cleared and the one being set; leaving
@@ -693,20 +673,14 @@ Partial Public Class UserControl1
                 End If
             End If
 
-            Dim j() As Boolean
-            Dim i() As Integer
-            Dim s() As String
-            ReDim j(0)
-            ReDim i(0)
-            ReDim s(0)
+            Dim j(0) As Boolean
+            Dim i(0) As Integer
 
             Dim tbl_index As Integer
 
             ' BitArray puts the least significant bit of each byte first.
             If Me.radBits.Checked Then
-                Dim bytes As BitArray
-
-                bytes = New BitArray(data)
+                Dim bytes As New BitArray(data)
                 ReDim j(bytes.Count - 1)
                 bytes.CopyTo(j, 0)
 
@@ -731,9 +705,7 @@ Partial Public Class UserControl1
 
 
             tbl_index = 0
-            ' The ReDim is replaced at once, and tblIR then shares the same array as data rather
-            ' than a copy.
-            ReDim tblIR(0)
+            ' tblIR shares the same array as data rather than a copy.
             tblIR = data
 
 
