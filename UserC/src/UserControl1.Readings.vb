@@ -268,8 +268,7 @@ Partial Public Class UserControl1
         lblVal1.Invoke(Sub()
                            lblVal1.Text = FormatWyniku(tblVals(_Displ_1), _tableDecimalPlaces(_Displ_1))
                            ' A non-numeric result such as "---" is shown in yellow.
-                           If IsNumeric(lblVal1.Text) = True Then
-                           Else
+                           If Not IsNumeric(lblVal1.Text) Then
                                lblVal1.ForeColor = Color.Yellow
                            End If
 
@@ -283,8 +282,7 @@ Partial Public Class UserControl1
                           End Sub)
         lblVal2.Invoke(Sub()
                            lblVal2.Text = FormatWyniku(tblVals(_Displ_2), _tableDecimalPlaces(_Displ_2))
-                           If IsNumeric(lblVal2.Text) = True Then
-                           Else
+                           If Not IsNumeric(lblVal2.Text) Then
                                lblVal2.ForeColor = Color.Yellow
                            End If
 
@@ -297,8 +295,7 @@ Partial Public Class UserControl1
                           End Sub)
         lblVal3.Invoke(Sub()
                            lblVal3.Text = FormatWyniku(tblVals(_Displ_3), _tableDecimalPlaces(_Displ_3))
-                           If IsNumeric(lblVal3.Text) = True Then
-                           Else
+                           If Not IsNumeric(lblVal3.Text) Then
                                lblVal3.ForeColor = Color.Yellow
                            End If
 
@@ -311,8 +308,7 @@ Partial Public Class UserControl1
                           End Sub)
         lblVal4.Invoke(Sub()
                            lblVal4.Text = FormatWyniku(tblVals(_Displ_4), _tableDecimalPlaces(_Displ_4))
-                           If IsNumeric(lblVal4.Text) = True Then
-                           Else
+                           If Not IsNumeric(lblVal4.Text) Then
                                lblVal4.ForeColor = Color.Yellow
                            End If
 
@@ -592,23 +588,23 @@ Partial Public Class UserControl1
 
     Private Sub ReadRH(_start, _len) 'Register Holding
 
-        Dim i04 As UShort
-        Dim i06 As Byte
-        Dim i07 As UShort
-        Dim i08 As Byte
+        Dim funcCode As UShort
+        Dim unit As Byte
+        Dim adr As UShort
+        Dim size As Byte
 
         ' 3, 2 and 4 in these methods match the Modbus function codes for holding registers,
         ' discrete inputs and input registers.
-        i04 = 3
+        funcCode = 3
         ' txtUnit.Text must parse to 0 to 255. Otherwise Convert.ToByte throws, and with no
         ' handler here the exception reaches the caller.
-        i06 = Convert.ToByte(txtUnit.Text)
+        unit = Convert.ToByte(txtUnit.Text)
         ' _start is one-based and the protocol address is zero-based, so register 1 is sent as
         ' address 0.
-        i07 = _start - 1
+        adr = _start - 1
         ' A _len above 255 throws OverflowException in the conversion to Byte.
-        i08 = _len
-        MBmaster.ReadHoldingRegister(i04, i06, i07, i08)
+        size = _len
+        MBmaster.ReadHoldingRegister(funcCode, unit, adr, size)
 
     End Sub
 
@@ -658,17 +654,17 @@ Partial Public Class UserControl1
         If IsNothing(MBmaster) Then Exit Sub
 
 
-        Dim i04 As UShort
-        Dim i06 As Byte
-        Dim i07 As UShort
-        Dim i08 As Byte
+        Dim funcCode As UShort
+        Dim unit As Byte
+        Dim adr As UShort
+        Dim size As Byte
 
-        i04 = 2
+        funcCode = 2
 
-        i06 = Convert.ToByte(0)
-        i07 = ReadStartAdr()
-        i08 = Convert.ToByte(100)
-        MBmaster.ReadDiscreteInputs(i04, i06, i07, i08)
+        unit = 0
+        adr = ReadStartAdr()
+        size = 100
+        MBmaster.ReadDiscreteInputs(funcCode, unit, adr, size)
 
 
     End Sub
@@ -677,24 +673,21 @@ Partial Public Class UserControl1
 
         If IsNothing(MBmaster) Then Exit Sub
 
-        Dim i04 As UShort
-        Dim i06 As Byte
-        Dim i07 As UShort
-        Dim i08 As Byte
+        Dim funcCode As UShort
+        Dim unit As Byte
+        Dim adr As UShort
+        Dim size As Byte
 
-        i04 = 4
+        funcCode = 4
 
-        i06 = Convert.ToByte(0)
-        i07 = ReadStartAdr()
-        Dim i As New Byte
-
-        i = 84
+        unit = 0
+        adr = ReadStartAdr()
+        size = 84
 
         ' When Firmware is above 0 the read covers 120 registers instead of 84.
-        If Firmware > 0 Then i = 120
+        If Firmware > 0 Then size = 120
 
-        i08 = Convert.ToByte(i)
-        MBmaster.ReadInputRegister(i04, i06, i07, i08)
+        MBmaster.ReadInputRegister(funcCode, unit, adr, size)
 
     End Sub
 
@@ -728,7 +721,7 @@ Partial Public Class UserControl1
         ' their previous values.
         Try
 
-            Dim x As Integer = 0
+            Dim intIndex As Integer = 0
 
             'Przekaźnik 1
             CzytajStrone(6)
@@ -744,12 +737,12 @@ Partial Public Class UserControl1
 
             CzytajStrone(81)
             ' Offset binary: a raw &H0000 gives -32768, &H8000 gives 0 and &HFFFF gives 32767.
-            AnaMinU0 = CInt(EDATA(1) + EDATA(2) * &H100 - 32768)
-            AnaMaxU0 = CInt(EDATA(3) + EDATA(4) * &H100 - 32768)
+            AnaMinU0 = EDATA(1) + EDATA(2) * &H100 - 32768
+            AnaMaxU0 = EDATA(3) + EDATA(4) * &H100 - 32768
 
             CzytajStrone(85)
-            AnaMinU1 = CInt(EDATA(1) + EDATA(2) * &H100 - 32768)
-            AnaMaxU1 = CInt(EDATA(3) + EDATA(4) * &H100 - 32768)
+            AnaMinU1 = EDATA(1) + EDATA(2) * &H100 - 32768
+            AnaMaxU1 = EDATA(3) + EDATA(4) * &H100 - 32768
 
 
             CzytajStrone(7)
@@ -769,33 +762,33 @@ Partial Public Class UserControl1
             AnaSource(2, 0) = EDATA(3)
             AnaSource(2, 1) = AnaSource(2, 0)
 
-            lblSrcVar1.Text = DecodeName((AnaSource(0, 0)), 0) & " (U1)"
-            lblSrcVar2.Text = DecodeName((AnaSource(2, 0)), 0) & " (U2)"
+            lblSrcVar1.Text = DecodeName(AnaSource(0, 0), 0) & " (U1)"
+            lblSrcVar2.Text = DecodeName(AnaSource(2, 0), 0) & " (U2)"
 
-            x = FindNameIndex(DecodeName((AnaSource(0, 0)), 0))
+            intIndex = FindNameIndex(DecodeName(AnaSource(0, 0), 0))
 
             ' When the source name is not found, the units show "---" and the relay thresholds get
             ' no decimals.
-            If x = -1 Then
+            If intIndex = -1 Then
                 lblUnit1_1.Text = "---"
                 lblUnit1_2.Text = lblUnit1_1.Text
                 _dataPointRelays(0) = 0
             Else
-                lblUnit1_1.Text = tblUnits(x)
+                lblUnit1_1.Text = tblUnits(intIndex)
                 lblUnit1_2.Text = lblUnit1_1.Text
-                _dataPointRelays(0) = _tableDecimalPlaces(x)
+                _dataPointRelays(0) = _tableDecimalPlaces(intIndex)
             End If
 
-            x = FindNameIndex(DecodeName((AnaSource(2, 0)), 0))
+            intIndex = FindNameIndex(DecodeName(AnaSource(2, 0), 0))
 
-            If x = -1 Then
+            If intIndex = -1 Then
                 lblUnit2_1.Text = "---"
                 lblUnit2_2.Text = lblUnit2_1.Text
                 _dataPointRelays(1) = 0
             Else
-                lblUnit2_1.Text = tblUnits(x)
+                lblUnit2_1.Text = tblUnits(intIndex)
                 lblUnit2_2.Text = lblUnit2_1.Text
-                _dataPointRelays(1) = _tableDecimalPlaces(x)
+                _dataPointRelays(1) = _tableDecimalPlaces(intIndex)
             End If
 
             ' NumericUpDown.Value throws ArgumentOutOfRangeException outside Minimum to Maximum,
