@@ -78,8 +78,7 @@ Partial Public Class UserControl1
 
         If Me.txtStartAdress.Text.IndexOf("0x", 0, Me.txtStartAdress.Text.Length) = 0 Then
             Dim arg As String = Me.txtStartAdress.Text.Replace("0x", "")
-            Dim rtn As UInt16 = Convert.ToUInt16(arg, 16)
-            Return rtn
+            Return Convert.ToUInt16(arg, 16)
         Else
             Return Convert.ToUInt16(Me.txtStartAdress.Text)
         End If
@@ -252,9 +251,9 @@ Partial Public Class UserControl1
                 ' Rows are added on a separate thread, so this setter does not wait for the grids.
                 ' AddRows then marshals the work back to the UI thread with Invoke. Its row may
                 ' land before or after the work done by Pomiary below.
-                Dim threadMamos As New Threading.Thread(AddressOf AddRows)
-                threadMamos.Name = "AddRows"
-                threadMamos.Start()
+                Dim threadAddRows As New Threading.Thread(AddressOf AddRows)
+                threadAddRows.Name = "AddRows"
+                threadAddRows.Start()
             Catch ex As Exception
             End Try
             fnPierwszyPing()
@@ -288,7 +287,6 @@ Partial Public Class UserControl1
             Return Nothing
         End Get
         Set(ByVal value As Dictionary(Of String, String))
-            dicPing = New Dictionary(Of String, String)
             ' The caller's dictionary is stored by reference. Later changes the caller makes to it
             ' are seen by subPonawiaj.
             dicPing = value
@@ -549,7 +547,6 @@ Partial Public Class UserControl1
             ' Only true has an effect. Setting false does not disconnect.
             If value Then
                 laczymy()
-            Else
             End If
             Me.Invalidate()
         End Set
@@ -591,14 +588,10 @@ Partial Public Class UserControl1
             Dim d As New tvAddNodeCallback(AddressOf tvAddNode)
             Me.Invoke(d, New Object() {tView, pNode, nSec})
         Else
-            Dim cnt As Int32 = 0
-            Dim bolJest As Boolean = False
             ' Exit For matters here. Removing a node while For Each is still enumerating Nodes
             ' would break the enumeration, so at most one matching child is removed.
             For Each Item As TreeNode In pNode.Nodes
                 If Item.Tag.MC.data = nSec.MC.data Then
-                    bolJest = True
-                    cnt += 1
                     pNode.Nodes.Remove(Item)
                     Exit For
                 End If
@@ -739,16 +732,15 @@ Partial Public Class UserControl1
         ' Level 1 is a module node and level 2 is its "IP address" child. Both resolve to the
         ' module node, whose Tag holds the module object. Selecting the root does nothing.
         Dim nLev As Int16 = TreeView.SelectedNode.Level
-        Dim rNode As TreeNode = Nothing
+        Dim moduleNode As TreeNode = Nothing
         If nLev > 0 Then
             Select Case nLev
                 Case 1
-                    rNode = TreeView.SelectedNode
+                    moduleNode = TreeView.SelectedNode
                 Case 2
-                    rNode = TreeView.SelectedNode.Parent
+                    moduleNode = TreeView.SelectedNode.Parent
             End Select
-            txtIP.Text = rNode.Tag.LI.data
-        Else
+            txtIP.Text = moduleNode.Tag.LI.data
         End If
 
     End Sub
