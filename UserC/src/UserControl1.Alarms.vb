@@ -67,24 +67,24 @@ Partial Public Class UserControl1
             Dim i As Integer = 0
 
             For Each s As String In astrNames
-                Dim test As CheckBox = New CheckBox()
-                pnlTemp.Controls.Add(test)
-                test.Location = New Point(10, intTop)
-                test.Text = astrHeaders(i)
-                test.ForeColor = Drawing.Color.White
-                test.Name = s
+                Dim chkKolumna As New CheckBox()
+                pnlTemp.Controls.Add(chkKolumna)
+                chkKolumna.Location = New Point(10, intTop)
+                chkKolumna.Text = astrHeaders(i)
+                chkKolumna.ForeColor = Drawing.Color.White
+                chkKolumna.Name = s
                 ' This is a late-bound lookup by column name on the grid that was clicked.
-                test.Checked = sender.Columns(s).Visible
+                chkKolumna.Checked = sender.Columns(s).Visible
 
                 ' VALUE_1 gets no visible checkbox, so that column cannot be switched from this
                 ' panel.
                 If s = "VALUE_1" Then
-                    test.Visible = False
+                    chkKolumna.Visible = False
                 End If
 
-                AddHandler test.CheckedChanged, AddressOf subObslugaCheck
+                AddHandler chkKolumna.CheckedChanged, AddressOf subObslugaCheck
 
-                test.Size = New Size(100, 20)
+                chkKolumna.Size = New Size(100, 20)
                 intTop = intTop + 20
                 i = i + 1
             Next
@@ -391,7 +391,7 @@ Partial Public Class UserControl1
 
     Private Function fnWrite1HR(ByVal Nr, ByVal val)
         Dim ID As UShort = 7
-        Dim unit As Byte = Convert.ToByte(0)
+        Dim unit As Byte = 0
         ' Register numbers start at 1 and protocol addresses start at 0, so Nr 1 is written to
         ' address 0.
         Dim StartAddress As UShort = Nr - 1
@@ -401,9 +401,7 @@ Partial Public Class UserControl1
 
     Private Function GetBytes(ByVal val As Integer) As Byte()
         Dim count As Integer = 1
-        Dim bits(count - 1) As Boolean
-        Dim bytes(count - 1) As Byte
-        ReDim bytes(count * 2 - 1)
+        Dim bytes(count * 2 - 1) As Byte
         For i As Integer = 0 To count - 1
             ' The bytes come out high byte first: 300 gives 1, 44. CShort limits val to -32768 to
             ' 32767.

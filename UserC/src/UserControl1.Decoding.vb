@@ -254,12 +254,12 @@ Partial Public Class UserControl1
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         'oczekujemy na Save
-        Dim dbl_msg As MsgBoxResult = _
+        Dim msgResult As MsgBoxResult = _
              MsgBox(arrLang("strUnit_031"), _
              MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, sender.toplevelcontrol.text)
 
         ' DefaultButton2 makes No the default answer, so pressing Enter saves nothing.
-        If dbl_msg = MsgBoxResult.No Then Exit Sub
+        If msgResult = MsgBoxResult.No Then Exit Sub
 
         _Displ_1 = ComboBox1.SelectedIndex
         _Displ_2 = ComboBox2.SelectedIndex
