@@ -57,15 +57,14 @@ namespace MultiMaMoS
             SourceStream = new StreamReader(FileName);
                 try
                 {
-                    // Sizes the buffer to the stream length; "- 1 + 1" cancels out, so a 120-byte
-                    // file gives 120 chars.
-                    TextData = new char[(int)SourceStream.BaseStream.Length - 1 + 1];
+                    // Sizes the buffer to the stream length, so a 120-byte file gives 120 chars.
+                    TextData = new char[(int)SourceStream.BaseStream.Length];
                     Przeczytane = await SourceStream.ReadAsync(TextData, 0, (int)SourceStream.BaseStream.Length);
                 }
                 finally
                 {
                     if (SourceStream != null)
-                        ((IDisposable)SourceStream).Dispose();
+                        SourceStream.Dispose();
                 }
             // Runs after the finally block, so the reader is already disposed and only the chars
             // read are used: multi-byte characters make fewer chars than the file has bytes.

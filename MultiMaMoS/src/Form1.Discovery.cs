@@ -23,12 +23,9 @@ namespace MultiMaMoS
         /// </summary>
         private void subDodajManualne()
         {
-            int i;
-            int loopTo;
-
             // Each address is handled in turn, one TCP connection at a time, because the same
             // sckTCP socket is reused for every slot.
-            for (i = 0, loopTo = 5; i <= loopTo; i++)
+            for (int i = 0; i <= 5; i++)
             {
                 var IpAdd = modINI.ReadIni("MANUAL", "IP" + i, mMain.StrPlikIni, "0");
                 if (string.Compare(IpAdd, "0") != 0)
@@ -47,7 +44,7 @@ namespace MultiMaMoS
                     {
                         Application.DoEvents();
                         Thread.Sleep(10);
-                        j = (int)Math.Round(j + 1d);
+                        j++;
                     }
                     while (j <= 50);
                     sckTCP.Disconnect();
@@ -64,11 +61,8 @@ namespace MultiMaMoS
             try
             {
                 string LastUsed;
-                int h;
-                int i;
-                int loopTo;
-                h = rNode.Nodes.Count - 1;
-                for (i = 0, loopTo = (int)h; i <= loopTo; i++)
+                int h = rNode.Nodes.Count - 1;
+                for (int i = 0; i <= h; i++)
                 {
                     LastUsed = modINI.ReadIni(rNode.Nodes[i].Nodes[1].Text, "LastUsedOn", mMain.StrPlikIni, "?");
                     // "?" is the read default, so it means the INI has no LastUsedOn for this MAC.
@@ -573,11 +567,11 @@ namespace MultiMaMoS
         /// </summary>
         private void sckUDP_DataArrival(int len, byte[] dat)
         {
-            var sndData = new byte[len - 1 + 1];
+            var sndData = new byte[len];
             Array.ConstrainedCopy(dat, 0, sndData, 0, len);
             if (len < 10)       // nie ma znaczenia naglowka i stopki
                 return;
-            var data = new byte[len - 1 - 10 + 1];
+            var data = new byte[len - 10];
             Array.ConstrainedCopy(sndData, 10, data, 0, len - 10);
             string strdata = Encoding.ASCII.GetString(data);
 
@@ -670,9 +664,9 @@ namespace MultiMaMoS
             byte[] preFix = prefix_MA(mac);
             string cmd = "PW" + pwd + "\r\n" + "RT" + "\r\n";
             byte[] RTCmd = Encoding.ASCII.GetBytes(cmd);
-            var tmp = new byte[preFix.Length + RTCmd.Length - 1 + 1];
+            var tmp = new byte[preFix.Length + RTCmd.Length];
             Array.ConstrainedCopy(preFix, 0, tmp, 0, preFix.Length); // adresowanie
-            Array.ConstrainedCopy(RTCmd, 0, tmp, preFix.Length + 0, RTCmd.Length); // dane 
+            Array.ConstrainedCopy(RTCmd, 0, tmp, preFix.Length, RTCmd.Length); // dane 
             return tmp;
         }
         /// <summary>
@@ -684,9 +678,9 @@ namespace MultiMaMoS
             byte[] preFix = prefix_MA(mac);
             string cmd = "PW" + pwd + "\r\n" + "FR" + "\r\n" + "RT" + "\r\n";
             byte[] FRCmd = Encoding.ASCII.GetBytes(cmd);
-            var tmp = new byte[preFix.Length + FRCmd.Length - 1 + 1];
+            var tmp = new byte[preFix.Length + FRCmd.Length];
             Array.ConstrainedCopy(preFix, 0, tmp, 0, preFix.Length);// adresowanie
-            Array.ConstrainedCopy(FRCmd, 0, tmp, preFix.Length + 0, FRCmd.Length); // dane 
+            Array.ConstrainedCopy(FRCmd, 0, tmp, preFix.Length, FRCmd.Length); // dane 
 
             return tmp;
         }

@@ -906,11 +906,11 @@ namespace MultiMaMoS
                 return;
             // Copies only the first len bytes, because dat may be larger than the part actually
             // received.
-            byte[] ty = new byte[len - 1 + 1];
+            byte[] ty = new byte[len];
             Array.ConstrainedCopy(dat, 0, ty, 0, len);
             // The payload is everything from byte 10 on; for len = 40 that is 30 bytes, read as
             // ASCII.
-            var ryxd = new byte[len - 1 - 10 + 1];
+            var ryxd = new byte[len - 10];
             Array.ConstrainedCopy(ty, 10, ryxd, 0, len - 10);
             string tymSTr = Encoding.ASCII.GetString(ryxd);
             // Only replies whose payload begins with "PW" are handled; anything else is ignored.

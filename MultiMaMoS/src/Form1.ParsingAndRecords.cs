@@ -19,7 +19,7 @@ namespace MultiMaMoS
             if (msg.Length > 0)
             {
                 var m = Strings.Split(msg, "\r\n", -1, CompareMethod.Binary);
-                for (int i = 0, loopTo = m.Length - 1; i <= loopTo; i++)
+                for (int i = 0; i < m.Length; i++)
                 {
                     // A line of two characters or fewer carries no data and is skipped, so a bare
                     // ID never clears a field set earlier.
@@ -713,7 +713,7 @@ namespace MultiMaMoS
             var sourceStream = File.Open(path, FileMode.Open);
             try
             {
-                var buffer = new byte[bufferSize - 1 + 1];
+                var buffer = new byte[bufferSize];
                 while (sourceStream.Read(buffer, 0, bufferSize) > 0)
                 {
                     object o = buffer;
