@@ -89,13 +89,10 @@ namespace MultiMaMoS
                 // Set only when marking finishes without an exception.
                 bolPierwszyEtap = true;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
                 // Any exception, for example a device node with fewer than two children, is
                 // swallowed, and bolPierwszyEtap is then left unchanged.
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                ProjectData.ClearProjectError();
             }
         }
 
@@ -382,22 +379,19 @@ namespace MultiMaMoS
 
         private TreeNode tvAddRootNode(TreeView tView, string sName)
         {
-            TreeNode tvAddRootNodeRet;
-
             if (sName.Length > 0)
             {
                 // Create the node.            
-                tvAddRootNodeRet = tView.Nodes.Add(sName);
+                TreeNode root = tView.Nodes.Add(sName);
                 // The root keeps the text passed in as its added name. TopNode's text is then
                 // replaced with the localized strMain_003.
                 tView.TopNode.Text = Conversions.ToString(mMain.arrLang["strMain_003"]);
+                return root;
             }
             else
             {
-                tvAddRootNodeRet = tView.Nodes.Add("Invalid node name!");
+                return tView.Nodes.Add("Invalid node name!");
             }
-
-            return tvAddRootNodeRet;
         }
 
         private string RemoveOneNode(TreeView tView, TreeNode pNode, TreeNode nd)
@@ -580,8 +574,7 @@ namespace MultiMaMoS
             if (strdata.Length >= 2 && string.Compare(strdata.Substring(0, 2), "PW") == 0)
                 if (!isUploadCmd) // nie wysylalem jakiejs komendy do urzadzenia
                 {
-                    clsSEC foundSec = new clsSEC();
-                    foundSec = parsingMsg(strdata);
+                    clsSEC foundSec = parsingMsg(strdata);
                     // An empty SP field marks a plain ping reply. Only the first LI seen for a MAC
                     // is kept in dicPing, and it never reaches the tree.
                     if (foundSec.SP.data.Length == 0)
@@ -615,8 +608,7 @@ namespace MultiMaMoS
                     // The flag is cleared first, so the next "PW" message is treated as a search
                     // reply even if parsing below returns early.
                     isUploadCmd = false;
-                    string s2;
-                    s2 = strdata.Replace("PW", "");
+                    string s2 = strdata.Replace("PW", "");
                     s2 = s2.Replace(Sec.SP.data, "").Trim();
                     var parms = s2.Split(':');
                     if (parms.Length < 2)

@@ -816,17 +816,14 @@ namespace MultiMaMoS
             // no address.
             if (Operators.CompareString(directIP, "", false) != 0)
             {
+                foreach (TreeNode tn in rNode.Nodes)
                 {
-                    var withBlock = rNode.Nodes;
-                    foreach (TreeNode tn in withBlock)
+                    // Child 0 of each device node holds its IP; a device already in the tree is
+                    // not queried again.
+                    if (Operators.CompareString(tn.Nodes[0].Text, directIP, false) == 0)
                     {
-                        // Child 0 of each device node holds its IP; a device already in the tree
-                        // is not queried again.
-                        if (Operators.CompareString(tn.Nodes[0].Text, directIP, false) == 0)
-                        {
-                            Interaction.MsgBox(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(mMain.arrLang["strMain_027"], " "), directIP), " "), mMain.arrLang["strMain_028"]), MsgBoxStyle.OkOnly, null);
-                            return;
-                        }
+                        Interaction.MsgBox(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(mMain.arrLang["strMain_027"], " "), directIP), " "), mMain.arrLang["strMain_028"]), MsgBoxStyle.OkOnly, null);
+                        return;
                     }
                 }
 
@@ -979,11 +976,10 @@ namespace MultiMaMoS
         private bool MyPing()
         {
             var p = new clsPing();
-            long Rtt = 0L;
             p.TimeOut = 500L;
             p.DataSize = 32;
             p.HostStr = "10.1.0.19";
-            Rtt = p.Ping();
+            long Rtt = p.Ping();
             if (Rtt == -1L)
                 return false;
             else

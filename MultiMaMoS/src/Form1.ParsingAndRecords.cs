@@ -15,7 +15,7 @@ namespace MultiMaMoS
         /// </summary>
         clsSEC parsingMsg(string msg)
         {
-            var parsingMsg = new clsSEC();
+            var sec = new clsSEC();
             if (msg.Length > 0)
             {
                 var m = Strings.Split(msg, "\r\n", -1, CompareMethod.Binary);
@@ -29,275 +29,275 @@ namespace MultiMaMoS
                         string ID = m[i].Substring(0, 2);
                         // Unknown IDs fall through without effect. If an ID repeats within one
                         // message, the later line overwrites the earlier one.
-                        switch (ID ?? "")
+                        switch (ID)
                         {
                             case "MC":
                                 {
-                                    parsingMsg.MC.name = "MC";
-                                    parsingMsg.MC.data = s;
+                                    sec.MC.name = "MC";
+                                    sec.MC.data = s;
                                     break;
                                 }
                             case "VR":
                                 {
-                                    parsingMsg.VR.name = "VR";
-                                    parsingMsg.VR.data = s;
+                                    sec.VR.name = "VR";
+                                    sec.VR.data = s;
                                     break;
                                 }
 
                             case "MN":
                                 {
-                                    parsingMsg.MN.name = "MN";
-                                    parsingMsg.MN.data = s;
+                                    sec.MN.name = "MN";
+                                    sec.MN.data = s;
                                     break;
                                 }
                             case "ST":
                                 {
-                                    parsingMsg.ST.name = "ST";
-                                    parsingMsg.ST.data = s;
+                                    sec.ST.name = "ST";
+                                    sec.ST.data = s;
                                     break;
                                 }
                             case "IM":
                                 {
-                                    parsingMsg.IM.name = "IM";
-                                    parsingMsg.IM.data = s;
+                                    sec.IM.name = "IM";
+                                    sec.IM.data = s;
                                     break;
                                 }
                             case "OP":
                                 {
-                                    parsingMsg.OP.name = "OP";
-                                    parsingMsg.OP.data = s;
+                                    sec.OP.name = "OP";
+                                    sec.OP.data = s;
                                     break;
                                 }
                             case "DD":
                                 {
-                                    parsingMsg.DD.name = "DD";
-                                    parsingMsg.DD.data = s;
+                                    sec.DD.name = "DD";
+                                    sec.DD.data = s;
                                     break;
                                 }
                             case "CP":
                                 {
-                                    parsingMsg.CP.name = "CP";
-                                    parsingMsg.CP.data = s;
+                                    sec.CP.name = "CP";
+                                    sec.CP.data = s;
                                     break;
                                 }
                             case "PO":
                                 {
-                                    parsingMsg.PO.name = "PO";
-                                    parsingMsg.PO.data = s;
+                                    sec.PO.name = "PO";
+                                    sec.PO.data = s;
                                     break;
                                 }
                             case "DG":
                                 {
-                                    parsingMsg.DG.name = "DG";
-                                    parsingMsg.DG.data = s;
+                                    sec.DG.name = "DG";
+                                    sec.DG.data = s;
                                     break;
                                 }
                             case "KA":
                                 {
-                                    parsingMsg.KA.name = "KA";
-                                    parsingMsg.KA.data = s;
+                                    sec.KA.name = "KA";
+                                    sec.KA.data = s;
                                     break;
                                 }
                             case "KI":
                                 {
-                                    parsingMsg.KI.name = "KI";
-                                    parsingMsg.KI.data = s;
+                                    sec.KI.name = "KI";
+                                    sec.KI.data = s;
                                     break;
                                 }
                             case "KE":
                                 {
-                                    parsingMsg.KE.name = "KE";
-                                    parsingMsg.KE.data = s;
+                                    sec.KE.name = "KE";
+                                    sec.KE.data = s;
                                     break;
                                 }
                             case "RI":
                                 {
-                                    parsingMsg.RI.name = "RI";
-                                    parsingMsg.RI.data = s;
+                                    sec.RI.name = "RI";
+                                    sec.RI.data = s;
                                     break;
                                 }
                             case "LI":
                                 {
-                                    parsingMsg.LI.name = "LI";
-                                    parsingMsg.LI.data = s;
+                                    sec.LI.name = "LI";
+                                    sec.LI.data = s;
                                     break;
                                 }
                             case "SM":
                                 {
-                                    parsingMsg.SM.name = "SM";
-                                    parsingMsg.SM.data = s;
+                                    sec.SM.name = "SM";
+                                    sec.SM.data = s;
                                     break;
                                 }
 
                             case "GW":
                                 {
-                                    parsingMsg.GW.name = "GW";
-                                    parsingMsg.GW.data = s;
+                                    sec.GW.name = "GW";
+                                    sec.GW.data = s;
                                     break;
                                 }
 
                             case "DS":
                                 {
-                                    parsingMsg.DS.name = "DS";
-                                    parsingMsg.DS.data = s;
+                                    sec.DS.name = "DS";
+                                    sec.DS.data = s;
                                     break;
                                 }
 
                             case "PI":
                                 {
-                                    parsingMsg.PI.name = "PI";
-                                    parsingMsg.PI.data = s;
+                                    sec.PI.name = "PI";
+                                    sec.PI.data = s;
                                     break;
                                 }
 
                             case "PP":
                                 {
-                                    parsingMsg.PP.name = "PP";
-                                    parsingMsg.PP.data = s;
+                                    sec.PP.name = "PP";
+                                    sec.PP.data = s;
                                     break;
                                 }
                             case "DP":
                                 {
-                                    parsingMsg.DP.name = "DP";
-                                    parsingMsg.DP.data = s;
+                                    sec.DP.name = "DP";
+                                    sec.DP.data = s;
                                     break;
                                 }
                             case "DI":
                                 {
-                                    parsingMsg.DI.name = "DI";
-                                    parsingMsg.DI.data = s;
+                                    sec.DI.name = "DI";
+                                    sec.DI.data = s;
                                     break;
                                 }
                             case "DW":
                                 {
-                                    parsingMsg.DW.name = "DW";
-                                    parsingMsg.DW.data = s;
+                                    sec.DW.name = "DW";
+                                    sec.DW.data = s;
                                     break;
                                 }
                             case "DH":
                                 {
-                                    parsingMsg.DH.name = "DH";
-                                    parsingMsg.DH.data = s;
+                                    sec.DH.name = "DH";
+                                    sec.DH.data = s;
                                     break;
                                 }
                             case "LP":
                                 {
-                                    parsingMsg.LP.name = "LP";
-                                    parsingMsg.LP.data = s;
+                                    sec.LP.name = "LP";
+                                    sec.LP.data = s;
                                     break;
                                 }
 
                             case "RP":
                                 {
-                                    parsingMsg.RP.name = "RP";
-                                    parsingMsg.RP.data = s;
+                                    sec.RP.name = "RP";
+                                    sec.RP.data = s;
                                     break;
                                 }
                             case "RH":
                                 {
-                                    parsingMsg.RH.name = "RH";
-                                    parsingMsg.RH.data = s;
+                                    sec.RH.name = "RH";
+                                    sec.RH.data = s;
                                     break;
                                 }
                             case "BR":
                                 {
-                                    parsingMsg.BR.name = "BR";
-                                    parsingMsg.BR.data = s;
+                                    sec.BR.name = "BR";
+                                    sec.BR.data = s;
                                     break;
                                 }
                             case "DB":
                                 {
-                                    parsingMsg.DB.name = "DB";
-                                    parsingMsg.DB.data = s;
+                                    sec.DB.name = "DB";
+                                    sec.DB.data = s;
                                     break;
                                 }
                             case "PR":
                                 {
-                                    parsingMsg.PR.name = "PR";
-                                    parsingMsg.PR.data = s;
+                                    sec.PR.name = "PR";
+                                    sec.PR.data = s;
                                     break;
                                 }
                             case "SB":
                                 {
-                                    parsingMsg.SB.name = "SB";
-                                    parsingMsg.SB.data = s;
+                                    sec.SB.name = "SB";
+                                    sec.SB.data = s;
                                     break;
                                 }
                             case "FL":
                                 {
-                                    parsingMsg.FL.name = "FL";
-                                    parsingMsg.FL.data = s;
+                                    sec.FL.name = "FL";
+                                    sec.FL.data = s;
                                     break;
                                 }
                             case "IT":
                                 {
-                                    parsingMsg.IT.name = "IT";
-                                    parsingMsg.IT.data = s;
+                                    sec.IT.name = "IT";
+                                    sec.IT.data = s;
                                     break;
                                 }
                             case "PT":
                                 {
-                                    parsingMsg.PT.name = "PT";
-                                    parsingMsg.PT.data = s;
+                                    sec.PT.name = "PT";
+                                    sec.PT.data = s;
                                     break;
                                 }
                             case "PS":
                                 {
-                                    parsingMsg.PS.name = "PS";
-                                    parsingMsg.PS.data = s;
+                                    sec.PS.name = "PS";
+                                    sec.PS.data = s;
                                     break;
                                 }
                             case "PD":
                                 {
-                                    parsingMsg.PD.name = "PD";
-                                    parsingMsg.PD.data = s;
+                                    sec.PD.name = "PD";
+                                    sec.PD.data = s;
                                     break;
                                 }
                             case "TE":
                                 {
-                                    parsingMsg.TE.name = "TE";
-                                    parsingMsg.TE.data = s;
+                                    sec.TE.name = "TE";
+                                    sec.TE.data = s;
                                     break;
                                 }
                             case "SS":
                                 {
-                                    parsingMsg.SS.name = "SS";
-                                    parsingMsg.SS.data = s;
+                                    sec.SS.name = "SS";
+                                    sec.SS.data = s;
                                     break;
                                 }
 
                             case "NP":
                                 {
-                                    parsingMsg.NP.name = "NP";
-                                    parsingMsg.NP.data = s;
+                                    sec.NP.name = "NP";
+                                    sec.NP.data = s;
                                     break;
                                 }
 
                             case "SP":
                                 {
-                                    parsingMsg.SP.name = "SP";
-                                    parsingMsg.SP.data = s;
+                                    sec.SP.name = "SP";
+                                    sec.SP.data = s;
                                     break;
                                 }
 
                             case "LG":
                                 {
-                                    parsingMsg.LG.name = "LG";
-                                    parsingMsg.LG.data = s;
+                                    sec.LG.name = "LG";
+                                    sec.LG.data = s;
                                     break;
                                 }
 
                             case "ER":
                                 {
-                                    parsingMsg.ER.name = "ER";
-                                    parsingMsg.ER.data = s;
+                                    sec.ER.name = "ER";
+                                    sec.ER.data = s;
                                     break;
                                 }
 
                             case "UN":
                                 {
-                                    parsingMsg.UN.name = "UN";
-                                    parsingMsg.UN.data = s;
+                                    sec.UN.name = "UN";
+                                    sec.UN.data = s;
                                     break;
                                 }
                         }
@@ -305,7 +305,7 @@ namespace MultiMaMoS
                 }
             }
 
-            return parsingMsg;
+            return sec;
         }
         /// <summary>
         /// Maps a MAC to its device slot: 1 to 4 for mMain.MAC1 to MAC4, or 0 when none match. The
@@ -338,7 +338,7 @@ namespace MultiMaMoS
         /// </summary>
         void tv_AfterSelect(object sender, TreeViewEventArgs e)
         {
-            short p = (short)tv.SelectedNode.Level;
+            int p = tv.SelectedNode.Level;
             TreeNode SelNode = null;
             // Selecting the root passes "", which leaves only RadioButton5 checked unless a slot
             // MAC is empty. It then hides all radios, because no device is selected.

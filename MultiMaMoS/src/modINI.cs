@@ -13,8 +13,6 @@ namespace MultiMaMoS
 
         public static object WriteIni(string PutKey, string PutVariable, string PutValue, string INIpath = "c:\\mPhoton\\PhotINI.ini")
         {
-            object functionReturnValue;
-
                 StreamWriter oStreamWriter = null;
                 FileStream oFileStream = null;
                 try
@@ -119,18 +117,15 @@ namespace MultiMaMoS
                     }
                     // The result is a boxed bool; any exception is swallowed and reported only as
                     // false.
-                    functionReturnValue = true;
+                    return true;
                 }
-                catch (Exception ex)
+                catch (Exception)
                 {
-                    ProjectData.SetProjectError(ex);
                     // A failed write still releases the file, so later calls can open it again;
                     // releasing may fail the same way and is then not reported twice.
                     try { oFileStream?.Dispose(); } catch (Exception) { }
-                    functionReturnValue = false;
-                    ProjectData.ClearProjectError();
+                    return false;
                 }
-            return functionReturnValue;
         }
 
         public static string ReadIni(string KEY, string Variable, string INIpath = "c:\\mPhoton\\PhotINI.ini", string DefVal = "0")
