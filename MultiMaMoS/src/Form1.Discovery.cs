@@ -32,9 +32,9 @@ namespace MultiMaMoS
                 {
                     // Fixed TCP port 50001. IPAddress.Parse throws on a malformed entry, so one
                     // bad INI value stops the remaining slots.
-                    var ep = new IPEndPoint(IPAddress.Parse(IpAdd), 50001);
+                    var ep = new IPEndPoint(IPAddress.Parse(IpAdd), bPort);
                     sckTCP.Connect(ep);
-                    cmdState = 1;
+                    cmdState = S_SEARCH;
                     // Pumps the message loop about 51 times with a 10 ms sleep, roughly half a
                     // second, so socket events for this device are handled before disconnecting.
                     // Without DoEvents the UI thread would block and no reply could be processed
@@ -225,10 +225,10 @@ namespace MultiMaMoS
             sckUDP.Bind(0, uzywajIP, false);  //  bindujemy automatycznie
             bolBylaZmianaBindAdresu = false;
 
-            UserControl11.wlNumerModulu = Conversions.ToString((short)1);  // aby loguwał informacje 
-            UserControl12.wlNumerModulu = Conversions.ToString((short)2);  // aby loguwał informacje
-            UserControl13.wlNumerModulu = Conversions.ToString((short)3);  // aby loguwał informacje
-            UserControl14.wlNumerModulu = Conversions.ToString((short)4);  // aby loguwał informacje
+            UserControl11.wlNumerModulu = "1";  // aby loguwał informacje 
+            UserControl12.wlNumerModulu = "2";  // aby loguwał informacje
+            UserControl13.wlNumerModulu = "3";  // aby loguwał informacje
+            UserControl14.wlNumerModulu = "4";  // aby loguwał informacje
 
             UserControl11.wlEtykieta = mMain.strNazMod1;
             UserControl12.wlEtykieta = mMain.strNazMod2;
@@ -240,30 +240,30 @@ namespace MultiMaMoS
             UserControl13.wlKolor = Color.FromName(mMain.strKolMod3);
             UserControl14.wlKolor = Color.FromName(mMain.strKolMod4);
 
-            UserControl11.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG0", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl11.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG1", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl11.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG2", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl11.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG3", mMain.StrPlikIni, Conversions.ToString(511)));
+            UserControl11.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG0", mMain.StrPlikIni, "511"));
+            UserControl11.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG1", mMain.StrPlikIni, "511"));
+            UserControl11.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG2", mMain.StrPlikIni, "511"));
+            UserControl11.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR11Visible", "intVisibleG3", mMain.StrPlikIni, "511"));
             UserControl11.wlWidoczneKolumny = true;
 
-            UserControl12.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG0", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl12.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG1", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl12.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG2", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl12.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG3", mMain.StrPlikIni, Conversions.ToString(511)));
+            UserControl12.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG0", mMain.StrPlikIni, "511"));
+            UserControl12.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG1", mMain.StrPlikIni, "511"));
+            UserControl12.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG2", mMain.StrPlikIni, "511"));
+            UserControl12.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR12Visible", "intVisibleG3", mMain.StrPlikIni, "511"));
             UserControl12.wlWidoczneKolumny = true;
 
             UserControl11.wlWidoczneKolumny = true;
 
-            UserControl13.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG0", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl13.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG1", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl13.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG2", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl13.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG3", mMain.StrPlikIni, Conversions.ToString(511)));
+            UserControl13.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG0", mMain.StrPlikIni, "511"));
+            UserControl13.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG1", mMain.StrPlikIni, "511"));
+            UserControl13.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG2", mMain.StrPlikIni, "511"));
+            UserControl13.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR13Visible", "intVisibleG3", mMain.StrPlikIni, "511"));
             UserControl13.wlWidoczneKolumny = true;
 
-            UserControl14.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG0", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl14.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG1", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl14.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG2", mMain.StrPlikIni, Conversions.ToString(511)));
-            UserControl14.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG3", mMain.StrPlikIni, Conversions.ToString(511)));
+            UserControl14.intVisibleG0 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG0", mMain.StrPlikIni, "511"));
+            UserControl14.intVisibleG1 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG1", mMain.StrPlikIni, "511"));
+            UserControl14.intVisibleG2 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG2", mMain.StrPlikIni, "511"));
+            UserControl14.intVisibleG3 = Conversions.ToInteger(modINI.ReadIni("CTR14Visible", "intVisibleG3", mMain.StrPlikIni, "511"));
             UserControl14.wlWidoczneKolumny = true;
 
 

@@ -423,7 +423,7 @@ namespace MultiMaMoS
                 else
                 {
                     // Passes the number 17 as a path string when the last folder is gone.
-                    FolderBrowserDialog1.SelectedPath = Conversions.ToString(17);
+                    FolderBrowserDialog1.SelectedPath = "17";
                 }
 
                 if (FolderBrowserDialog1.ShowDialog() != DialogResult.OK)
@@ -831,7 +831,7 @@ namespace MultiMaMoS
                 // connect to the remote host
                 sckTCP.Connect(RemoteIPEndPoint);
                 // request for data and set the state to 1
-                cmdState = 1;
+                cmdState = S_SEARCH;
                 // Pumps messages for about 51 × 10 ms, roughly half a second, so the connect and
                 // data events can run before the disconnect.
                 int i = 0;
@@ -853,7 +853,7 @@ namespace MultiMaMoS
             // prepared set message, 3 a reset, 4 an upload header, 5 a factory reset.
             switch (cmdState)
             {
-                case 1:
+                case S_SEARCH:
                     {
                         byte[] b = Sec.SeachMsgBytes(SchPwd, false);
                         sckTCP.Send(b.Length, b);
@@ -861,27 +861,27 @@ namespace MultiMaMoS
                         break;
                     }
 
-                case 2:
+                case S_SET:
                     {
                         sckTCP.Send(bSetMsg.Length, bSetMsg);
                         break;
                     }
 
-                case 3:
+                case S_RESET:
                     {
                         byte[] b = Reset(Sec.MC.data, Sec.SP.data);
                         sckTCP.Send(b.Length, b);
                         break;
                     }
 
-                case 4:
+                case S_UPLOAD:
                     {
                         byte[] b = Sec.UploadMsg(Sec.MC.data, Sec.SP.data, checked((int)fLen));
                         sckTCP.Send(b.Length, b);
                         break;
                     }
 
-                case 5:
+                case S_FACTORY:
                     {
                         byte[] b = FactoryReset(Sec.MC.data, Sec.SP.data);
                         sckTCP.Send(b.Length, b);
@@ -891,7 +891,7 @@ namespace MultiMaMoS
 
             // Cleared after each send so that a later connect sends nothing unless a new state is
             // set.
-            cmdState = 0;
+            cmdState = S_NULL;
         }
 
         private void sckTCP_DataArrival(int len, byte[] dat)
