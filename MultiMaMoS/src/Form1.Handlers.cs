@@ -329,7 +329,7 @@ namespace MultiMaMoS
             OpenFileDialog1.FileName = "";
             OpenFileDialog1.ShowDialog();
             string strPlik = OpenFileDialog1.FileName;
-            if (Operators.CompareString(strPlik, "", false) == 0)
+            if (string.IsNullOrEmpty(strPlik))
                 return;
             if (File.Exists(strPlik))
                 Process.Start(strPlik, "");
@@ -383,7 +383,7 @@ namespace MultiMaMoS
                     string strFodler = mMain.LastExportFolder;
                     // Adds a trailing backslash when missing; an empty folder string would throw
                     // here.
-                    if (Operators.CompareString(strFodler.Substring(checked(Strings.Len(strFodler) - 1)), "\\", false) != 0)
+                    if (strFodler.Substring(checked(Strings.Len(strFodler) - 1)) != "\\")
                         strFodler = strFodler + "\\";
                     var kr = new FileInfo(Fdst);
                     string Fdst2 = strFodler + kr.Name;
@@ -433,12 +433,12 @@ namespace MultiMaMoS
                     return;
                 }
                 string strFodler = FolderBrowserDialog1.SelectedPath;
-                if (Operators.CompareString(strFodler, "", false) == 0)
+                if (string.IsNullOrEmpty(strFodler))
                     return;
                 File.Copy(TempFile, Fdst2, true);
                 Cursor = Cursors.WaitCursor;
                 modExportXLSX.PobierzPomiary(Fdst, Fdst2);
-                if (Operators.CompareString(strFodler.Substring(checked(Strings.Len(strFodler) - 1)), "\\", false) != 0)
+                if (strFodler.Substring(checked(Strings.Len(strFodler) - 1)) != "\\")
                     strFodler = strFodler + "\\";
                 kn = new FileInfo(Fdst2);
                 Fdst = strFodler + kn.Name;
@@ -650,7 +650,7 @@ namespace MultiMaMoS
 
                 FolderBrowserDialog1.ShowDialog();
                 string strFolder = FolderBrowserDialog1.SelectedPath;
-                if (Operators.CompareString(strFolder, "", false) == 0)
+                if (string.IsNullOrEmpty(strFolder))
                     return;
                 mMain.LastExportFolder = strFolder;
                 LblLastExportFolder.Text = strFolder;
@@ -814,13 +814,13 @@ namespace MultiMaMoS
             My.MyProject.Forms.frmRecznyAdres.ShowDialog(this);
             // directIP is filled by the manual-address dialog; an empty string means the user gave
             // no address.
-            if (Operators.CompareString(directIP, "", false) != 0)
+            if (!string.IsNullOrEmpty(directIP))
             {
                 foreach (TreeNode tn in rNode.Nodes)
                 {
                     // Child 0 of each device node holds its IP; a device already in the tree is
                     // not queried again.
-                    if (Operators.CompareString(tn.Nodes[0].Text, directIP, false) == 0)
+                    if (tn.Nodes[0].Text == directIP)
                     {
                         Interaction.MsgBox(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(Operators.ConcatenateObject(mMain.arrLang["strMain_027"], " "), directIP), " "), mMain.arrLang["strMain_028"]), MsgBoxStyle.OkOnly, null);
                         return;
@@ -911,7 +911,7 @@ namespace MultiMaMoS
             Array.ConstrainedCopy(ty, 10, ryxd, 0, len - 10);
             string tymSTr = Encoding.ASCII.GetString(ryxd);
             // Only replies whose payload begins with "PW" are handled; anything else is ignored.
-            if (Operators.CompareString(tymSTr.Substring(0, 2), "PW", false) == 0)
+            if (tymSTr.Substring(0, 2) == "PW")
             {
                 // The same "PW" reply has two meanings: a search answer when no upload command is
                 // pending, or upload connection data when isUploadCmd is set.

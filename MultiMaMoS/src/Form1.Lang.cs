@@ -63,7 +63,7 @@ namespace MultiMaMoS
                 modINI.WriteIni("CTR1" + nr + "Visible", "intVisibleG1", Conversions.ToString(panele[i].intVisibleG1), mMain.StrPlikIni);
                 modINI.WriteIni("CTR1" + nr + "Visible", "intVisibleG2", Conversions.ToString(panele[i].intVisibleG2), mMain.StrPlikIni);
                 modINI.WriteIni("CTR1" + nr + "Visible", "intVisibleG3", Conversions.ToString(panele[i].intVisibleG3), mMain.StrPlikIni);
-                if (Operators.CompareString(macs[i], "FF:FF:FF:FF:FF:FF", false) != 0)
+                if (macs[i] != "FF:FF:FF:FF:FF:FF")
                     modINI.WriteIni(macs[i], "DeviceName", panele[i].wlEtykieta, mMain.StrPlikIni);
             }
             modINI.WriteIni("MainSettings", "intPeriod", Conversions.ToString(mMain.intPeriod), mMain.StrPlikIni);

@@ -399,7 +399,7 @@ namespace MultiMaMoS
                 // Readings refuse to start when all four device controls still show "---", meaning
                 // no device has an address. With & every comparison is evaluated, but the result
                 // is the same as with &&.
-                if (Operators.CompareString(UserControl11.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl12.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl13.wlIpAddress, "---", false) == 0 & Operators.CompareString(UserControl14.wlIpAddress, "---", false) == 0)
+                if (UserControl11.wlIpAddress == "---" & UserControl12.wlIpAddress == "---" & UserControl13.wlIpAddress == "---" & UserControl14.wlIpAddress == "---")
                 {
                     // Answering Yes opens the rescan window. Either answer leaves the timer off.
                     if (Interaction.MsgBox(mMain.arrLang["strMain_006"], MsgBoxStyle.YesNo | MsgBoxStyle.Question, mMain.arrLang["strMain_007"]) == MsgBoxResult.Yes)
@@ -494,7 +494,7 @@ namespace MultiMaMoS
                             var strSciezkaNowegoPliku = mMain.LastExportFolder;
                             // Adds a trailing backslash when missing, so the file name below is
                             // joined as a path segment.
-                            if (Operators.CompareString(strSciezkaNowegoPliku.Substring(Strings.Len(strSciezkaNowegoPliku) - 1), @"\", false) != 0)
+                            if (strSciezkaNowegoPliku.Substring(Strings.Len(strSciezkaNowegoPliku) - 1) != @"\")
                                 strSciezkaNowegoPliku += @"\";
                             FileInfo newFile = new FileInfo(strPlikXLSX);
                             var strKeepXLSX = strSciezkaNowegoPliku + newFile.Name;

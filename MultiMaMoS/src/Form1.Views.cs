@@ -48,7 +48,7 @@ namespace MultiMaMoS
                 if (Operators.CompareString(tn.Nodes[1].Text, MAC, false) == 0)
                 {
                     panel.wlIpAddress = tn.Nodes[0].Text;
-                    panel.wlNotBroadcast = Operators.CompareString(tn.Nodes[2].Text, "Manual", false) == 0;
+                    panel.wlNotBroadcast = tn.Nodes[2].Text == "Manual";
                     modINI.WriteIni(MAC, "LastUsedOn", Strings.Format(DateAndTime.Now, "yyyy-MM-dd HH:mm"), mMain.StrPlikIni);
                 }
             }
@@ -132,7 +132,7 @@ namespace MultiMaMoS
         private bool CzyPlikZapisowAktualny()
         {
             PowinnaNazwaPliku = Strings.Format(DateAndTime.Now.Date, "yyyy-MM-dd") + ".awf";
-            return Operators.CompareString(KrotkaNazwaPliku(mMain.StrXLSXplik), PowinnaNazwaPliku, false) == 0;
+            return KrotkaNazwaPliku(mMain.StrXLSXplik) == PowinnaNazwaPliku;
         }
     }
 }

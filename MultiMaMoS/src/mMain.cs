@@ -50,7 +50,7 @@ namespace MultiMaMoS
 
             // Mono has no public documents folder, so the user's own documents are used there.
             StrPubDok = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments);
-            if (Operators.CompareString(StrPubDok, "", false) == 0)
+            if (string.IsNullOrEmpty(StrPubDok))
                 StrPubDok = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments);
             strXLSXFolder = StrPubDok + "\\" + Application.ProductName + "\\XLSX";
             strXLSXTymFolder = StrPubDok + "\\" + Application.ProductName + "\\TempXLSX";

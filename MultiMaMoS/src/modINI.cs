@@ -149,7 +149,7 @@ namespace MultiMaMoS
                             string compLine = Strings.LCase(iniLine);
                             if (Strings.InStr(compLine, "[", CompareMethod.Binary) != 0)
                                 eof = false;
-                            if (Operators.CompareString(compLine, KEY, false) == 0)
+                            if (compLine == KEY)
                                 eof = true;
                             if ((Strings.InStr(compLine, "[", CompareMethod.Binary) == 0 & eof))
                             {
@@ -172,7 +172,7 @@ namespace MultiMaMoS
                         }
                         // A missing name and an empty value both yield DefVal, which is "0" unless
                         // given.
-                        if (Operators.CompareString(localReadIni, "", false) == 0)
+                        if (string.IsNullOrEmpty(localReadIni))
                             localReadIni = DefVal;
                         oStreamReader.Close();
                         oStreamReader = null;
