@@ -27,10 +27,10 @@ namespace MultiMaMoS
         }
 
         /// <summary>
-        /// Closes any earlier socket and binds a new one; a null address binds to any. The flag
+        /// Closes any earlier socket and binds a new one; a null address binds to any. reuseAddress
         /// allows sharing the local port with other sockets.
         /// </summary>
-        public void Bind(int port, IPAddress address, bool flag)
+        public void Bind(int port, IPAddress address, bool reuseAddress)
         {
             try
             {
@@ -38,7 +38,7 @@ namespace MultiMaMoS
                     _sock.Close();
                 _sock = new Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp);
                 _sock.EnableBroadcast = true;
-                if (flag)
+                if (reuseAddress)
                     _sock.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
                 _sock.Bind(new IPEndPoint(address ?? IPAddress.Any, port));
                 Odbieraj(_sock);

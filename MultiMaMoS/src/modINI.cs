@@ -132,7 +132,7 @@ namespace MultiMaMoS
         {
             // True while the reader is inside the requested section; any line containing "["
             // resets it, which is why values have their brackets escaped.
-            bool eof = false;
+            bool inSection = false;
                 string localReadIni = "";
                 KEY = "[" + Strings.LCase(KEY) + "]";
                 Variable = Strings.LCase(Variable);
@@ -148,10 +148,10 @@ namespace MultiMaMoS
                             string iniLine = oStreamReader.ReadLine().Trim();
                             string compLine = Strings.LCase(iniLine);
                             if (Strings.InStr(compLine, "[", CompareMethod.Binary) != 0)
-                                eof = false;
+                                inSection = false;
                             if (compLine == KEY)
-                                eof = true;
-                            if ((Strings.InStr(compLine, "[", CompareMethod.Binary) == 0 & eof))
+                                inSection = true;
+                            if ((Strings.InStr(compLine, "[", CompareMethod.Binary) == 0 & inSection))
                             {
                                 // The name must start the trimmed, lowercased line; the value is
                                 // cut from the original line so its case is kept.
