@@ -561,12 +561,12 @@ namespace MultiMaMoS
         /// </summary>
         private void sckUDP_DataArrival(int len, byte[] dat)
         {
-            var sndData = new byte[len];
-            Array.ConstrainedCopy(dat, 0, sndData, 0, len);
+            var rcvData = new byte[len];
+            Array.ConstrainedCopy(dat, 0, rcvData, 0, len);
             if (len < 10)       // nie ma znaczenia naglowka i stopki
                 return;
             var data = new byte[len - 10];
-            Array.ConstrainedCopy(sndData, 10, data, 0, len - 10);
+            Array.ConstrainedCopy(rcvData, 10, data, 0, len - 10);
             string strdata = Encoding.ASCII.GetString(data);
 
             // Only payloads starting with "PW" are handled. isUploadCmd decides whether this is a
@@ -613,12 +613,12 @@ namespace MultiMaMoS
                     var parms = s2.Split(':');
                     if (parms.Length < 2)
                         return;
-                    var parms2 = parms[0];
-                    parms2 = parms2.Replace("FW", "");
-                    long longlen;
+                    var upIP = parms[0];
+                    upIP = upIP.Replace("FW", "");
+                    long upPort;
                     try
                     {
-                        longlen = Conversions.ToLong(parms[1]);
+                        upPort = Conversions.ToLong(parms[1]);
                     }
                     catch (InvalidCastException)
                     {
@@ -630,13 +630,13 @@ namespace MultiMaMoS
                     }
                     // The port must lie in 0 to 65535 before the cast to int. Non-numeric or
                     // overflowing text has already returned.
-                    if (longlen < IPEndPoint.MinPort || longlen > IPEndPoint.MaxPort)
+                    if (upPort < IPEndPoint.MinPort || upPort > IPEndPoint.MaxPort)
                         return;
                     IPAddress upAddr;
-                    if (!IPAddress.TryParse(parms2, out upAddr))
+                    if (!IPAddress.TryParse(upIP, out upAddr))
                         return;
 
-                    var ep = new IPEndPoint(upAddr, (int)longlen);
+                    var ep = new IPEndPoint(upAddr, (int)upPort);
                     sckTcpUp.Connect(ep);
                     isUploading = true;
                 }

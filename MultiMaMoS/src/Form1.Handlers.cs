@@ -508,11 +508,11 @@ namespace MultiMaMoS
                 ProgressBar1.Value = 0;
             else
             {
-                kk = checked(kk + 1);
-                if (kk > mMain.intPeriod)
-                    kk = 1;
-                else if (kk > ProgressBar1.Maximum) kk = ProgressBar1.Maximum;
-                ProgressBar1.Value = kk;
+                intProgressTick = checked(intProgressTick + 1);
+                if (intProgressTick > mMain.intPeriod)
+                    intProgressTick = 1;
+                else if (intProgressTick > ProgressBar1.Maximum) intProgressTick = ProgressBar1.Maximum;
+                ProgressBar1.Value = intProgressTick;
             }
         }
 
@@ -539,8 +539,8 @@ namespace MultiMaMoS
 
         private void DataGridView1_CellMouseUp(object sender, DataGridViewCellMouseEventArgs e)
         {
-            R = e.RowIndex;
-            C = e.ColumnIndex;
+            WybranyWiersz = e.RowIndex;
+            WybranaKolumna = e.ColumnIndex;
         }
 
         /// <summary>
@@ -738,7 +738,7 @@ namespace MultiMaMoS
         /// </summary>
         public void showInfo(string arg)
         {
-            ttt = arg;
+            strOstatniaInfo = arg;
             Label5.Text = arg;
             Text = arg;
             this.Update();
@@ -903,13 +903,13 @@ namespace MultiMaMoS
                 return;
             // Copies only the first len bytes, because dat may be larger than the part actually
             // received.
-            byte[] ty = new byte[len];
-            Array.ConstrainedCopy(dat, 0, ty, 0, len);
+            byte[] rcvData = new byte[len];
+            Array.ConstrainedCopy(dat, 0, rcvData, 0, len);
             // The payload is everything from byte 10 on; for len = 40 that is 30 bytes, read as
             // ASCII.
-            var ryxd = new byte[len - 10];
-            Array.ConstrainedCopy(ty, 10, ryxd, 0, len - 10);
-            string tymSTr = Encoding.ASCII.GetString(ryxd);
+            var data = new byte[len - 10];
+            Array.ConstrainedCopy(rcvData, 10, data, 0, len - 10);
+            string tymSTr = Encoding.ASCII.GetString(data);
             // Only replies whose payload begins with "PW" are handled; anything else is ignored.
             if (tymSTr.Substring(0, 2) == "PW")
             {

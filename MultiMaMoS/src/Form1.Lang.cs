@@ -13,9 +13,9 @@ namespace MultiMaMoS
         /// </summary>
         private void subAddMenuLang()
         {
-            MenuStrip1.Items.Add(menu1);
+            MenuStrip1.Items.Add(mnuJezyki);
             foreach (string jezyk in clsLang.lstJezyki)
-                menu1.DropDownItems.Add(jezyk, null, mnuJezyk_Click);
+                mnuJezyki.DropDownItems.Add(jezyk, null, mnuJezyk_Click);
         }
 
         private void mnuJezyk_Click(object sender, EventArgs e)
@@ -31,7 +31,7 @@ namespace MultiMaMoS
         /// </summary>
         private void subLoadLangs()
         {
-            menu1.Text = Conversions.ToString(mMain.arrLang["mMenuStr_028"]);
+            mnuJezyki.Text = Conversions.ToString(mMain.arrLang["mMenuStr_028"]);
             btnStartStop.Text = Conversions.ToString(mMain.arrLang[tmrOdczyty.Enabled ? "btnStartStopStop" : "btnStartStopStart"]);
             rNode.Text = Conversions.ToString(mMain.arrLang["strMain_003"]);
             foreach (Control c in new Control[] { Button2, Button3, Button4, Button5, Button6, Button7, Button8, Button9, Button10, Button11, Button12, Button13,

@@ -425,7 +425,7 @@ namespace MultiMaMoS
             {
                 tmrProgress.Enabled = true;
                 // The counter restarts at 1 each time readings start.
-                kk = 1;
+                intProgressTick = 1;
             }
 
             // The four device controls are told the new running state so they match the timer.

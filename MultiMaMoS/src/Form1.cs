@@ -90,8 +90,8 @@ namespace MultiMaMoS
 
         private delegate void ZdAutoEventHandler(object fname);
         private ZdAutoEventHandler ZdAutoEvent;
-		private System.Windows.Forms.ToolStripMenuItem menu1;
-        private string ttt;
+		private System.Windows.Forms.ToolStripMenuItem mnuJezyki;
+        private string strOstatniaInfo;
         private bool bolBylaZmianaBindAdresu;
         private long NrPomiaru;
         private List<IPAddress> ListaAdresow;
@@ -105,12 +105,11 @@ namespace MultiMaMoS
         internal int directPort;
         internal bool isSchOk;
         internal string SchPwd;
-        private object xxx;
-        private int R;
-        private int C;
+        private int WybranyWiersz;
+        private int WybranaKolumna;
         private readonly string TempFile;
         private DateTime PunktTime;
-        private int kk;
+        private int intProgressTick;
 
         public Form1()
         {
@@ -123,12 +122,12 @@ namespace MultiMaMoS
 			Resize += new System.EventHandler(Form1_Resize);
 			MaximizedBoundsChanged += new System.EventHandler(Form1_MaximizedBoundsChanged);
 
-            menu1 = new ToolStripMenuItem();
+            mnuJezyki = new ToolStripMenuItem();
             // The menu caption comes from mMain.arrLang by key, so mMain.arrLang must be filled
             // before this form is constructed or the lookup runs against an empty or missing
             // table.
-            menu1.Text = Microsoft.VisualBasic.CompilerServices.Conversions.ToString(mMain.arrLang["mMenuStr_028"]);
-            menu1.Name = "mnuItem1";
+            mnuJezyki.Text = Microsoft.VisualBasic.CompilerServices.Conversions.ToString(mMain.arrLang["mMenuStr_028"]);
+            mnuJezyki.Name = "mnuItem1";
 
             NrPomiaru = 0L;
             ListaAdresow = new List<IPAddress>();
@@ -145,7 +144,7 @@ namespace MultiMaMoS
             // Starting point for time measured from form creation; later code compares against
             // this value.
             PunktTime = Microsoft.VisualBasic.DateAndTime.Now;
-            kk = 0;
+            intProgressTick = 0;
             // All socket objects and command state are created before InitializeComponent, so any
             // designer-raised event that reaches them finds them non-null.
             sckUDP = new clsSckUDP();
