@@ -90,7 +90,7 @@ namespace MultiMaMoS
                             iniBuffer = Strings.Left(iniBuffer, varPos) + PutVariable + "=" + PutValue + Strings.Mid(iniBuffer, valueEnd);
                         }
                     }
-                    // Removes the "\r" of the "\r\n" prefix added at line 116.
+                    // Removes the "\r" of the "\r\n" prefix added to iniBuffer above.
                     iniBuffer = Strings.Mid(iniBuffer, 2);
                     while (Strings.InStr(iniBuffer, "\r\n\r\n\r\n", CompareMethod.Binary) != 0)
                         iniBuffer = Strings.Replace(iniBuffer, "\r\n\r\n\r\n", "\r\n\r\n", 1, -1, CompareMethod.Binary);
