@@ -335,7 +335,7 @@ namespace MultiMaMoS
                 Process.Start(strPlik, "");
             else
             {
-                Interaction.MsgBox(Operators.ConcatenateObject(Operators.ConcatenateObject(mMain.arrLang["strMain_014"], " "), strPlik), MsgBoxStyle.Exclamation, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_012"]));
+                Interaction.MsgBox(Operators.ConcatenateObject(Operators.ConcatenateObject(mMain.arrLang["strMain_014"], " "), strPlik), MsgBoxStyle.Exclamation, mMain.arrLang["strMain_012"]);
             }
         }
 
@@ -449,13 +449,13 @@ namespace MultiMaMoS
                 modINI.WriteIni("MainSettings", "LastExportFolder", strFodler, mMain.StrPlikIni);
 
                 Cursor = Cursors.Default;
-                if (Interaction.MsgBox(RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_016"]), MsgBoxStyle.OkCancel | MsgBoxStyle.AbortRetryIgnore | MsgBoxStyle.Information | MsgBoxStyle.DefaultButton2, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_017"])) == MsgBoxResult.Yes)
+                if (Interaction.MsgBox(mMain.arrLang["strMain_016"], MsgBoxStyle.OkCancel | MsgBoxStyle.AbortRetryIgnore | MsgBoxStyle.Information | MsgBoxStyle.DefaultButton2, mMain.arrLang["strMain_017"]) == MsgBoxResult.Yes)
                     Process.Start(Fdst, "");
             }
             catch (Exception ex)
             {
                 Cursor = Cursors.Default;
-                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_018"]));
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, mMain.arrLang["strMain_018"]);
             }
         }
 
@@ -474,7 +474,7 @@ namespace MultiMaMoS
         {
             try
             {
-                if (Interaction.MsgBox(RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_019"]), MsgBoxStyle.YesNo | MsgBoxStyle.Question | MsgBoxStyle.DefaultButton2, null) == MsgBoxResult.Yes)
+                if (Interaction.MsgBox(mMain.arrLang["strMain_019"], MsgBoxStyle.YesNo | MsgBoxStyle.Question | MsgBoxStyle.DefaultButton2, null) == MsgBoxResult.Yes)
                 {
                     if (tmrOdczyty.Enabled)
                         tmrOdczyty.Enabled = false;
@@ -489,7 +489,7 @@ namespace MultiMaMoS
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_020"]));
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, mMain.arrLang["strMain_020"]);
             }
         }
 
@@ -658,7 +658,7 @@ namespace MultiMaMoS
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, RuntimeHelpers.GetObjectValue(mMain.arrLang["strMain_022"]));
+                Interaction.MsgBox(ex.Message, MsgBoxStyle.Exclamation, mMain.arrLang["strMain_022"]);
             }
         }
 
