@@ -172,7 +172,7 @@ namespace MultiMaMoS
             // Index 0 of the command-line arguments is the program itself, so "autostart" is
             // looked for in the first real argument, compared in lower case.
             var arg = Environment.GetCommandLineArgs();
-            if (Information.UBound(arg, 1) > 0)
+            if (arg.Length > 1)
                 if (string.Compare(Strings.LCase(arg[1]), "autostart") == 0)
                     bolAutoStart = true;
             if (bolAutoStart)
@@ -293,7 +293,7 @@ namespace MultiMaMoS
             ControlBox = true;
             MinimizeBox = false;
             MaximizeBox = false;
-            Text = Conversions.ToString(Operators.ConcatenateObject(Text + " v.: " + Application.ProductVersion, Interaction.IIf(bolAutoStart, " - Autostart", "")));
+            Text = Text + " v.: " + Application.ProductVersion + (bolAutoStart ? " - Autostart" : "");
             // Centres the form on the primary screen's working area, sized to GroupBox1 rather
             // than the whole form.
             Location = new Point((int)Math.Round(Screen.PrimaryScreen.WorkingArea.Width / 2d - GroupBox1.Width / 2d), (int)Math.Round(Screen.PrimaryScreen.WorkingArea.Height / 2d - GroupBox1.Height / 2d));
