@@ -358,7 +358,7 @@ namespace MultiMaMoS
                 My.MyProject.Forms.frmSplash.showInfo(Conversions.ToString(numTmr));
                 // A file already exported has an .xlsx in the XLSX folder whose name starts with
                 // its base name.
-                if (Directory.GetFiles(mMain.strXLSXFolder, Strings.Replace(objFile.Name.ToString(), ".awf", "", 1, -1, CompareMethod.Binary) + "*.xlsx", SearchOption.TopDirectoryOnly).Length > 0)
+                if (Directory.GetFiles(mMain.strXLSXFolder, Strings.Replace(objFile.Name, ".awf", "", 1, -1, CompareMethod.Binary) + "*.xlsx", SearchOption.TopDirectoryOnly).Length > 0)
                 {
                     continue;
                 }
@@ -380,13 +380,13 @@ namespace MultiMaMoS
                 bool bolISDIR = Directory.Exists(mMain.LastExportFolder);
                 if (bolISDIR)
                 {
-                    string strFodler = mMain.LastExportFolder;
+                    string strFolder = mMain.LastExportFolder;
                     // Adds a trailing backslash when missing; an empty folder string would throw
                     // here.
-                    if (strFodler.Substring(checked(Strings.Len(strFodler) - 1)) != "\\")
-                        strFodler = strFodler + "\\";
+                    if (strFolder.Substring(checked(Strings.Len(strFolder) - 1)) != "\\")
+                        strFolder = strFolder + "\\";
                     var kr = new FileInfo(Fdst);
-                    string Fdst2 = strFodler + kr.Name;
+                    string Fdst2 = strFolder + kr.Name;
                     File.Move(Fdst, Fdst2);
                     File.SetAttributes(Fdst2, FileAttributes.Normal);
                 }
@@ -432,21 +432,21 @@ namespace MultiMaMoS
                     File.Delete(Fdst3);
                     return;
                 }
-                string strFodler = FolderBrowserDialog1.SelectedPath;
-                if (string.IsNullOrEmpty(strFodler))
+                string strFolder = FolderBrowserDialog1.SelectedPath;
+                if (string.IsNullOrEmpty(strFolder))
                     return;
                 File.Copy(TempFile, Fdst2, true);
                 Cursor = Cursors.WaitCursor;
                 modExportXLSX.PobierzPomiary(Fdst, Fdst2);
-                if (strFodler.Substring(checked(Strings.Len(strFodler) - 1)) != "\\")
-                    strFodler = strFodler + "\\";
+                if (strFolder.Substring(checked(Strings.Len(strFolder) - 1)) != "\\")
+                    strFolder = strFolder + "\\";
                 kn = new FileInfo(Fdst2);
-                Fdst = strFodler + kn.Name;
+                Fdst = strFolder + kn.Name;
                 File.Move(Fdst2, Fdst);
                 File.SetAttributes(Fdst, FileAttributes.Normal);
                 // Deletes the time-stamped .awf copy, which was only the export's source.
                 File.Delete(Fdst3);
-                modINI.WriteIni("MainSettings", "LastExportFolder", strFodler, mMain.StrPlikIni);
+                modINI.WriteIni("MainSettings", "LastExportFolder", strFolder, mMain.StrPlikIni);
 
                 Cursor = Cursors.Default;
                 if (Interaction.MsgBox(mMain.arrLang["strMain_016"], MsgBoxStyle.OkCancel | MsgBoxStyle.AbortRetryIgnore | MsgBoxStyle.Information | MsgBoxStyle.DefaultButton2, mMain.arrLang["strMain_017"]) == MsgBoxResult.Yes)

@@ -486,10 +486,10 @@ namespace MultiMaMoS
                         // The export folder is read again from the INI file on every rollover. It
                         // defaults to the public documents folder plus the product name.
                         mMain.LastExportFolder = modINI.ReadIni("MainSettings", "LastExportFolder", mMain.StrPlikIni, mMain.StrPubDok + @"\" + Application.ProductName + @"\");
-                        bool WekaFolderExists = Directory.Exists(mMain.LastExportFolder);
+                        bool bolISDIR = Directory.Exists(mMain.LastExportFolder);
                         // If the export folder does not exist, the workbook stays in
                         // strXLSXFolder.
-                        if (WekaFolderExists)
+                        if (bolISDIR)
                         {
                             var strSciezkaNowegoPliku = mMain.LastExportFolder;
                             // Adds a trailing backslash when missing, so the file name below is

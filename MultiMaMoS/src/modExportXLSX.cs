@@ -40,11 +40,11 @@ namespace MultiMaMoS
 
             // Only a line with exactly two parts gets a value cell, so a value that itself
             // contains ';' is dropped.
-            var szukin = Tekst.Split(';');
-            if (szukin.Length == 2)
+            var czesci = Tekst.Split(';');
+            if (czesci.Length == 2)
             {
-                ws_.Cell("A" + NrLinii).Value = Strings.Replace(szukin[0], "\"", "", 1, -1, CompareMethod.Binary);
-                var wartosc = szukin[1].ToString();
+                ws_.Cell("A" + NrLinii).Value = Strings.Replace(czesci[0], "\"", "", 1, -1, CompareMethod.Binary);
+                var wartosc = czesci[1];
                 // The value may carry HTML entities; they are decoded before the date parse so
                 // that a date string like "2020-01-01&nbsp;12:00" still parses.
                 wartosc = wartosc.Replace("&nbsp;", " ");
@@ -62,13 +62,13 @@ namespace MultiMaMoS
                 }
                 else
                 {
-                    ws_.Cell("E" + NrLinii).Value = Strings.Replace(szukin[1], "\"", "", 1, -1, CompareMethod.Binary);
+                    ws_.Cell("E" + NrLinii).Value = Strings.Replace(czesci[1], "\"", "", 1, -1, CompareMethod.Binary);
                     ws_.Cell("E" + NrLinii).Style.NumberFormat.Format = "@";
                 }
             }
             else
             {
-                ws_.Cell("A" + NrLinii).Value = Strings.Replace(szukin[0], "\"", "", 1, -1, CompareMethod.Binary);
+                ws_.Cell("A" + NrLinii).Value = Strings.Replace(czesci[0], "\"", "", 1, -1, CompareMethod.Binary);
             }
         }
 
