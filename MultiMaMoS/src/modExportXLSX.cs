@@ -364,7 +364,7 @@ namespace MultiMaMoS
         /// </summary>
         private static string DecodeNameQ(int Nr)
         {
-            return "Q" + Conversions.ToString(Nr - 18 - 1);
+            return "Q" + Conversions.ToString(Nr - 19);
         }
 
         /// <summary>
